@@ -735,7 +735,6 @@ namespace GEDLL
             // 1 for meters, 0 for feet.
             LispString += rbtnUnitsMeters.Checked ? " 1 " : " 0 ";
 
-            LispString += f.LispString;
             LispString += f.LispString + ")";
         }
 
