@@ -2,8 +2,8 @@
  * Plays the CAD host's part: creates GEDLL's COM class by its ProgId as the host's LISP does
  * (vlax-create-object "GEDLL.Interface"), calls it late-bound, defines UTM zone 14 north,
  * converts a few coordinates, composes a KML with styles, a line, a polygon and points, writes it
- * (first argument, or gedll-example.kml) and opens the import-points dialog, which closes itself
- * after a few seconds when nobody answers it.
+ * (first argument, or gedll-example.kml in the temp folder) and opens the import-points dialog,
+ * which closes itself after a few seconds when nobody answers it.
  */
 using System;
 using System.Linq;
@@ -38,7 +38,7 @@ namespace GEDLL.Example
             for (int i = 0; i < lot.Length; i += 3)
                 Call("DrawKmlPointGE", new[] { lot[i], lot[i + 1], lot[i + 2] }, "V" + (i / 3 + 1), "Lot 1 vertex", "vertex");
             Call("SetKmlView", 486050.0, 2148050.0, 500.0, 500.0);
-            string file = args.Length > 0 ? args[0] : "gedll-example.kml";
+            string file = args.Length > 0 ? args[0] : System.IO.Path.Combine(System.IO.Path.GetTempPath(), "gedll-example.kml");
             Call("WriteKmlFile", file);
             Console.WriteLine("KML written to " + file);
 
