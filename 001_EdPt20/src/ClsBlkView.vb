@@ -315,15 +315,8 @@ Friend Class ClsBlkView
     Private Sub GetFileName()
         Dim tempFolder As String, tempFile As String, lenTemp As Integer, lenRet As Integer
 
-        lenTemp = MAX_PATH
-        tempFile = Space(lenTemp)
-        lenRet = GetTempPath(lenTemp, tempFile)
-        ' GetTempPath returns the number of characters it wrote, so only that many are kept.
-        tempFolder = Left(tempFile, lenRet)
-
-        tempFile = Space(lenTemp)
-        lenRet = GetTempFileName(tempFolder, "bmp", 0, tempFile)
-        mvarFileName = Left(tempFile, InStr(1, tempFile, vbNullChar) - 1)
+        ' The kernel32 calls do not load here; the framework creates the same empty temp file.
+        mvarFileName = IO.Path.GetTempFileName()
     End Sub
 
     ''' <summary>
