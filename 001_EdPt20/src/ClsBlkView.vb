@@ -2,11 +2,6 @@ Option Strict Off
 Option Explicit On
 Friend Class ClsBlkView
 
-    ''' <summary>
-    ''' Buffer length, in characters, handed to GetTempPath and GetTempFileName in GetFileName.
-    ''' </summary>
-    Const MAX_PATH As Short = 260
-
     Const vbPicTypeBitmap As Short = 1
 
     ''' <summary>
@@ -69,9 +64,6 @@ Friend Class ClsBlkView
     ''' </summary>
     Private mvarhInst As Integer
 
-    Private Declare Function GetTempPath Lib "kernel32" Alias "GetTempPathA" (ByVal nBufferLength As Integer, ByVal lpBuffer As String) As Integer
-
-    Private Declare Function GetTempFileName Lib "kernel32" Alias "GetTempFileNameA" (ByVal lpszPath As String, ByVal lpPrefixString As String, ByVal wUnique As Integer, ByVal lpTempFileName As String) As Integer
     Private Structure GUID
         Dim Data1 As Integer
         Dim Data2 As Short
@@ -308,14 +300,9 @@ Friend Class ClsBlkView
     End Function
 
     ''' <summary>
-    ''' Asks Windows for the temp folder, then for a unique name with prefix "bmp" in it; passing 0
-    ''' as the unique value also creates the empty file, and the returned name is cut at its first
-    ''' null character.
+    ''' Creates an empty file with a unique name in the temp folder and keeps its name.
     ''' </summary>
     Private Sub GetFileName()
-        Dim tempFolder As String, tempFile As String, lenTemp As Integer, lenRet As Integer
-
-        ' The kernel32 calls do not load here; the framework creates the same empty temp file.
         mvarFileName = IO.Path.GetTempFileName()
     End Sub
 

@@ -28,18 +28,19 @@ namespace Autodesk.AutoCAD.Interop
         public string SupportPath { get; set; }
     }
 
-    [ProgId("AutoCAD.Application.21")]
+    [ProgId(ProgIdName)]
     public class AcadApplication
     {
+        private const string ProgIdName = "AutoCAD.Application.21";
         private System.Windows.Forms.Form window;
         private readonly List<string> arx = new List<string>();
 
         public AcadApplication()
         {
-            ActiveDocument = new AcadDocument(this);
+            ActiveDocument = new AcadDocument();
             Preferences = new AcadPreferences { SupportPath = AppDomain.CurrentDomain.BaseDirectory };
             Path = AppDomain.CurrentDomain.BaseDirectory;
-            RunningObjects.Register("AutoCAD.Application.21", this);
+            RunningObjects.Register(ProgIdName, this);
         }
 
         public AcadDocument ActiveDocument { get; private set; }
@@ -69,11 +70,10 @@ namespace Autodesk.AutoCAD.Interop
         private int nextHandle = 0x100;
         internal readonly Dictionary<string, AcadEntity> Objects = new Dictionary<string, AcadEntity>(StringComparer.OrdinalIgnoreCase);
 
-        internal AcadDocument(AcadApplication app)
+        internal AcadDocument()
         {
-            Application = app;
             Name = "Drawing1.dwg";
-            Layers = new AcadLayers(this);
+            Layers = new AcadLayers();
             Linetypes = new AcadLineTypes();
             Blocks = new AcadBlocks();
             SelectionSets = new AcadSelectionSets();
@@ -84,7 +84,6 @@ namespace Autodesk.AutoCAD.Interop
             Lisp = new Lisp(this);
         }
 
-        public AcadApplication Application { get; private set; }
         public string Name { get; set; }
         public AcadLayer ActiveLayer { get; set; }
         public AcadLayers Layers { get; private set; }
@@ -145,8 +144,7 @@ namespace Autodesk.AutoCAD.Interop
             var block = doc.Blocks.Item(name);
             return Add(new AcadBlockReference
             {
-                Block = block,
-                Name = name, InsertionPoint = Points.Copy(insertionPoint),
+                Block = block, InsertionPoint = Points.Copy(insertionPoint),
                 XScaleFactor = xScale, YScaleFactor = yScale, ZScaleFactor = zScale, Rotation = rotation
             });
         }
@@ -183,8 +181,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 
     public class AcadLayers : AcadTable<AcadLayer>
     {
-        private readonly Autodesk.AutoCAD.Interop.AcadDocument doc;
-        internal AcadLayers(Autodesk.AutoCAD.Interop.AcadDocument doc) : base(l => l.Name) { this.doc = doc; }
+        internal AcadLayers() : base(l => l.Name) { }
         public AcadLayer Add(string name) { return AddItem(name, () => new AcadLayer { Name = name, color = 7, Linetype = "Continuous" }); }
     }
 
@@ -221,8 +218,8 @@ namespace Autodesk.AutoCAD.Interop.Common
         public int color { get; set; } = 256;
         public string Linetype { get; set; } = "ByLayer";
         /// <summary>Deleted entities leave the drawing: their handle no longer resolves.</summary>
-        public bool Deleted { get; private set; }
-        public void Delete() { Document.Objects.Remove(Handle); Deleted = true; }
+        public bool Deleted { get { return !Document.Objects.ContainsKey(Handle); } }
+        public void Delete() { Document.Objects.Remove(Handle); }
         public void Erase() { Delete(); }
     }
 
@@ -231,7 +228,7 @@ namespace Autodesk.AutoCAD.Interop.Common
         private double[] coordinates;
         private readonly Dictionary<string, Tuple<short[], object[]>> xdata = new Dictionary<string, Tuple<short[], object[]>>();
         public object Coordinates { get { return coordinates.Clone(); } set { coordinates = Autodesk.AutoCAD.Interop.Points.Copy(value); } }
-        /// <summary>Returns the extended data stored under one application name; both arrays stay empty when there is none.</summary>
+        /// <summary>Returns the extended data stored under one application name; both come back as Nothing when there is none.</summary>
         public void GetXData(string appName, ref object xdataType, ref object xdataValue)
         {
             Tuple<short[], object[]> d;
@@ -271,7 +268,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 
     public class AcadBlockReference : AcadEntity
     {
-        public string Name { get; set; }
+        public string Name { get { return Block.Name; } }
         public double[] InsertionPoint { get; set; }
         public double XScaleFactor { get; set; }
         public double YScaleFactor { get; set; }
