@@ -1,4 +1,4 @@
-Imports System
+﻿Imports System
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
@@ -375,8 +375,7 @@ Module Module1
             End While
             If i <> j Then
                 For ij = i - 1 To j - 1
-                    gss.Rows(ij).Cells(1).Style.ForeColor = Color.Red
-                    gss.Rows(ij).Cells(1).Style.ForeColor = Color.Red
+                    gss.Rows(ij).Cells(0).Style.ForeColor = Color.Red
                 Next
                 weatcnt = weatcnt + 1
             End If

@@ -66,4 +66,18 @@ Public Class HostSessionTests
                            End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ValidationPaintsRepeatedNumbersAndRepeatedCoordinatesRed()
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI", "2A"}, {"1", 50.0, 60.0, 2.0, "BM", "2B"}, {"3", 10.0004, 20.0, 3.0, "PC", "2C"}, {"4", 90.0, 90.0, 4.0, "PT", "2D"})
+                               doc.SendCommand("(ValDatPtEd) ")
+                               Dim red = Function(r As DataGridViewRow, c As Integer) r.Cells(c).Style.ForeColor = Color.Red
+                               Dim rows = Grid.Rows.Cast(Of DataGridViewRow)().ToDictionary(Function(r) CStr(r.Cells(6).Value))
+                               Assert.True(red(rows("2A"), 0) AndAlso red(rows("2B"), 0))
+                               Assert.False(red(rows("2C"), 0) OrElse red(rows("2D"), 0))
+                               Assert.True(red(rows("2A"), 1) AndAlso red(rows("2A"), 2) AndAlso red(rows("2C"), 1))
+                               Assert.False(red(rows("2B"), 1) OrElse red(rows("2D"), 2))
+                           End Sub)
+    End Sub
+
 End Class
