@@ -1,6 +1,7 @@
 ' Drives the point editor as the CAD host does: the AutoCAD stand-in's LISP calls the plug-in's
 ' <LispFunction>s, and the tests read the grid and flags the plug-in's own code leaves behind.
 Imports Autodesk.AutoCAD.Interop
+Imports Autodesk.AutoCAD.Interop.Common
 Imports EdPt20
 Imports Xunit
 
@@ -13,17 +14,27 @@ Public Class HostSessionTests
         doc.Lisp.NetLoad(GetType(EdPt20.Application).Assembly)
     End Sub
 
-    ' Sends (SetLthPt n) (InitPtEd), one row per point (number, x, y, z, description, handle), and shows the table.
-    Private Sub Load(ParamArray points()() As Object)
+    ' Draws each point (number, x, y, z, description) with its number and description texts and
+    ' CVL_PUNTO XData, then sends (SetLthPt n) (InitPtEd), one row per point and (InitShowEdPt).
+    Private Function Load(ParamArray points()() As Object) As AcadPoint()
+        If Not doc.Layers.Contains("PUNTOS") Then doc.Layers.Add("PUNTOS")
+        Dim drawn(points.Length - 1) As AcadPoint
         doc.SendCommand("(SetLthPt " & points.Length & ") (InitPtEd) ")
         For r = 1 To points.Length
             Dim p = points(r - 1)
+            Dim pt = doc.ModelSpace.AddPoint(New Double() {p(1), p(2), p(3)})
+            pt.Layer = "PUNTOS"
+            Dim numText = doc.ModelSpace.AddText(p(0), New Double() {p(1) + 1, p(2) + 1, p(3)}, 1)
+            Dim descText = doc.ModelSpace.AddText(p(4), New Double() {p(1) + 1, p(2) - 1, p(3)}, 1)
+            pt.SetXData(New Short() {1001, 1000, 1000, 1005, 1005}, New Object() {"CVL_PUNTO", p(0), p(4), numText.Handle, descText.Handle})
+            drawn(r - 1) = pt
             doc.SendCommand(String.Format(Globalization.CultureInfo.InvariantCulture,
-                "(TxtCellEdPt {0} 1 ""{1}"") (NumCellEdPt {0} 2 {2}) (NumCellEdPt {0} 3 {3}) (NumCellEdPt {0} 4 {4}) (TxtCellEdPt {0} 5 ""{5}"") (TxtCellEdPt {0} 7 ""{6}"") ",
-                r, p(0), p(1), p(2), p(3), p(4), p(5)))
+                "(TxtCellEdPt {0} 1 ""{1}"") (NumCellEdPt {0} 2 {2}) (NumCellEdPt {0} 3 {3}) (NumCellEdPt {0} 4 {4}) (TxtCellEdPt {0} 5 ""{5}"") (TxtCellEdPt {0} 6 ""PUNTOS"") (TxtCellEdPt {0} 7 ""{6}"") (TxtCellEdPt {0} 8 ""0"") ",
+                r, p(0), p(1), p(2), p(3), p(4), pt.Handle))
         Next
         doc.SendCommand("(InitShowEdPt) ")
-    End Sub
+        Return drawn
+    End Function
 
     Private Shared ReadOnly Property Table As Form
         Get
@@ -53,8 +64,8 @@ Public Class HostSessionTests
     <Fact>
     Public Sub HostFillsAndShowsTheTableThenSelectsARowByHandle()
         DismissingMessages(Sub()
-                               Load({"1", 10.0, 20.0, 1.0, "PI", "2A"}, {"2", 30.0, 40.0, 2.0, "BM", "2B"})
-                               doc.SendCommand("(SetMinMaxValPBar 0 2) (SetValPBar 2) (SelRowPt ""2B"" 1) ")
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               doc.SendCommand("(SetMinMaxValPBar 0 2) (SetValPBar 2) (SelRowPt """ & pts(1).Handle & """ 1) ")
                                Assert.True(Table.Visible)
                                Assert.Equal(2, Grid.Rows.Count)
                                Assert.Equal("BM", CStr(Grid.Rows(1).Cells(4).Value))
@@ -69,14 +80,37 @@ Public Class HostSessionTests
     <Fact>
     Public Sub ValidationPaintsRepeatedNumbersAndRepeatedCoordinatesRed()
         DismissingMessages(Sub()
-                               Load({"1", 10.0, 20.0, 1.0, "PI", "2A"}, {"1", 50.0, 60.0, 2.0, "BM", "2B"}, {"3", 10.0004, 20.0, 3.0, "PC", "2C"}, {"4", 90.0, 90.0, 4.0, "PT", "2D"})
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"1", 50.0, 60.0, 2.0, "BM"}, {"3", 10.0004, 20.0, 3.0, "PC"}, {"4", 90.0, 90.0, 4.0, "PT"})
                                doc.SendCommand("(ValDatPtEd) ")
                                Dim red = Function(r As DataGridViewRow, c As Integer) r.Cells(c).Style.ForeColor = Color.Red
-                               Dim rows = Grid.Rows.Cast(Of DataGridViewRow)().ToDictionary(Function(r) CStr(r.Cells(6).Value))
-                               Assert.True(red(rows("2A"), 0) AndAlso red(rows("2B"), 0))
-                               Assert.False(red(rows("2C"), 0) OrElse red(rows("2D"), 0))
-                               Assert.True(red(rows("2A"), 1) AndAlso red(rows("2A"), 2) AndAlso red(rows("2C"), 1))
-                               Assert.False(red(rows("2B"), 1) OrElse red(rows("2D"), 2))
+                               Dim rows = Grid.Rows.Cast(Of DataGridViewRow)().ToDictionary(Function(r) CStr(r.Cells(4).Value))
+                               Assert.True(red(rows("PI"), 0) AndAlso red(rows("BM"), 0))
+                               Assert.False(red(rows("PC"), 0) OrElse red(rows("PT"), 0))
+                               Assert.True(red(rows("PI"), 1) AndAlso red(rows("PI"), 2) AndAlso red(rows("PC"), 1))
+                               Assert.False(red(rows("BM"), 1) OrElse red(rows("PT"), 2))
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UpdatingAnEditedRowMovesThePointAndItsTextsAndRewritesItsNumber()
+        DismissingMessages(Sub()
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               Grid.CurrentCell = Grid.Rows(0).Cells(1)
+                               Grid.BeginEdit(True)
+                               Grid.EditingControl.Text = "15"
+                               Grid.CurrentCell = Grid.Rows(0).Cells(0)
+                               Grid.BeginEdit(True)
+                               Grid.EditingControl.Text = "1A"
+                               Grid.CurrentCell = Grid.Rows(1).Cells(0)
+                               CType(CType(Table, Tabpt).ToolStrip1.Items("ActualPt"), ToolStripButton).PerformClick()
+                               Assert.Equal({15.0, 20.0, 1.0}, CType(pts(0).Coordinates, Double()))
+                               Dim types As Object = Nothing, values As Object = Nothing
+                               pts(0).GetXData("CVL_PUNTO", types, values)
+                               Dim numText = CType(doc.HandleToObject(values(3)), AcadText)
+                               Assert.Equal("1A", numText.TextString)
+                               Assert.Equal({16.0, 21.0, 1.0}, CType(numText.InsertionPoint, Double()))
+                               Assert.Equal("1A", values(1))
+                               Assert.Equal({30.0, 40.0, 2.0}, CType(pts(1).Coordinates, Double()))
                            End Sub)
     End Sub
 
