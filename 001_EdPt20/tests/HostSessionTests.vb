@@ -48,10 +48,16 @@ Public Class HostSessionTests
         End Get
     End Property
 
-    ' Closes any message box the plug-in opens while the action runs, so a test never waits on a user.
+    ' Answers every modal form the plug-in opens while the action runs, so a test never waits on a
+    ' user: a message box gets Yes (or is closed), a dialog is accepted.
     Private Shared Sub DismissingMessages(action As Action)
         Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub() System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
+        AddHandler t.Tick, Sub()
+                               For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(m) m.Modal).ToList()
+                                   Dim yes = f.Controls.Find("accept", True).Concat(f.Controls.OfType(Of Button)().Where(Function(b) b.Text.Replace("&", "") = "Yes")).OfType(Of Button)().FirstOrDefault()
+                                   If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
+                               Next
+                           End Sub
         t.Start()
         Try
             action()
@@ -111,6 +117,31 @@ Public Class HostSessionTests
                                Assert.Equal({16.0, 21.0, 1.0}, CType(numText.InsertionPoint, Double()))
                                Assert.Equal("1A", values(1))
                                Assert.Equal({30.0, 40.0, 2.0}, CType(pts(1).Coordinates, Double()))
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingSelectedRowsErasesTheirPointsAndTexts()
+        DismissingMessages(Sub()
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
+                               Dim count = doc.ModelSpace.Count
+                               Grid.Rows(1).Selected = True
+                               CType(CType(Table, Tabpt).ToolStrip1.Items("DelPt"), ToolStripButton).PerformClick()
+                               Assert.True(pts(1).Deleted)
+                               Assert.Equal(count - 3, doc.ModelSpace.Count)
+                               Assert.Equal({"1", "3"}, Grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingWithTheRepeatOptionsKeepsTheFirstOfEachRepeatedPoint()
+        DismissingMessages(Sub()
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 10.0, 20.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"}, {"3", 70.0, 80.0, 4.0, "PT"})
+                               doc.SendCommand("(ValDatPtEd) ")
+                               CType(CType(Table, Tabpt).ToolStrip1.Items("DelPt"), ToolStripButton).PerformClick()
+                               Assert.Equal({False, True, False, True}, pts.Select(Function(p) p.Deleted))
+                               Assert.Equal(2, Grid.Rows.Count)
+                               Assert.Equal(6, doc.ModelSpace.Count)
                            End Sub)
     End Sub
 
