@@ -49,11 +49,13 @@ Public Class HostSessionTests
     End Property
 
     ' Answers every modal form the plug-in opens while the action runs, so a test never waits on a
-    ' user: a message box gets Yes (or is closed), a dialog is accepted.
-    Private Shared Sub DismissingMessages(action As Action)
+    ' user: the plug-in's own dialogs go to dialog when given, a message box gets Yes (or is
+    ' closed), another dialog is accepted.
+    Private Shared Sub DismissingMessages(action As Action, Optional dialog As Action(Of Form) = Nothing)
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(m) m.Modal).ToList()
+                                   If dialog IsNot Nothing AndAlso f.GetType().Assembly Is GetType(Tabpt).Assembly Then dialog(f) : Continue For
                                    Dim yes = f.Controls.Find("accept", True).Concat(f.Controls.OfType(Of Button)().Where(Function(b) b.Text.Replace("&", "") = "Yes")).OfType(Of Button)().FirstOrDefault()
                                    If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
                                Next
@@ -108,7 +110,7 @@ Public Class HostSessionTests
                                Grid.BeginEdit(True)
                                Grid.EditingControl.Text = "1A"
                                Grid.CurrentCell = Grid.Rows(1).Cells(0)
-                               CType(CType(Table, Tabpt).ToolStrip1.Items("ActualPt"), ToolStripButton).PerformClick()
+                               Click("ActualPt")
                                Assert.Equal({15.0, 20.0, 1.0}, CType(pts(0).Coordinates, Double()))
                                Dim types As Object = Nothing, values As Object = Nothing
                                pts(0).GetXData("CVL_PUNTO", types, values)
@@ -126,7 +128,7 @@ Public Class HostSessionTests
                                Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
                                Dim count = doc.ModelSpace.Count
                                Grid.Rows(1).Selected = True
-                               CType(CType(Table, Tabpt).ToolStrip1.Items("DelPt"), ToolStripButton).PerformClick()
+                               Click("DelPt")
                                Assert.True(pts(1).Deleted)
                                Assert.Equal(count - 3, doc.ModelSpace.Count)
                                Assert.Equal({"1", "3"}, Grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
@@ -138,10 +140,40 @@ Public Class HostSessionTests
         DismissingMessages(Sub()
                                Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 10.0, 20.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"}, {"3", 70.0, 80.0, 4.0, "PT"})
                                doc.SendCommand("(ValDatPtEd) ")
-                               CType(CType(Table, Tabpt).ToolStrip1.Items("DelPt"), ToolStripButton).PerformClick()
+                               Click("DelPt")
                                Assert.Equal({False, True, False, True}, pts.Select(Function(p) p.Deleted))
                                Assert.Equal(2, Grid.Rows.Count)
                                Assert.Equal(6, doc.ModelSpace.Count)
+                           End Sub)
+    End Sub
+
+    Private Shared Sub Click(name As String)
+        CType(CType(Table, Tabpt).ToolStrip1.Items(name), ToolStripButton).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub InsertingABlockOnSelectedRowsPlacesOneReferencePerPointAndCanBeUndone()
+        Dim dib = BitConverter.GetBytes(40).Concat(BitConverter.GetBytes(2)).Concat(BitConverter.GetBytes(2)).Concat(BitConverter.GetBytes(1S)).Concat(BitConverter.GetBytes(24S)).Concat(New Byte(39) {}).ToArray()
+        doc.Blocks.Add(New Double() {0, 0, 0}, "PTO").Preview = BitConverter.ToString(dib).Replace("-", "")
+        Dim preview As Image = Nothing
+        DismissingMessages(Sub()
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
+                               Grid.Rows(0).Selected = True
+                               Grid.Rows(2).Selected = True
+                               Click("InsBlkPtSel")
+                               Dim refs = doc.ModelSpace.OfType(Of AcadBlockReference)().ToList()
+                               Assert.Equal(2, refs.Count)
+                               Assert.All(refs, Sub(b) Assert.Equal("PTO", b.Name))
+                               Assert.Equal({{10.0, 20.0, 1.0}, {50.0, 60.0, 3.0}}.Cast(Of Double).ToArray(), refs.OrderBy(Function(b) b.InsertionPoint(0)).SelectMany(Function(b) b.InsertionPoint))
+                               Assert.Equal(2, preview.Width)
+                               Click("DelBlks")
+                               Assert.Empty(doc.ModelSpace.OfType(Of AcadBlockReference)())
+                           End Sub,
+                           Sub(f)
+                               Dim blocks = CType(f, FrmBlkPt)
+                               blocks.LstBlk.SelectedItem = "PTO"
+                               preview = blocks.Image1.Image
+                               blocks.CmbOK.PerformClick()
                            End Sub)
     End Sub
 
