@@ -177,4 +177,39 @@ Public Class HostSessionTests
                            End Sub)
     End Sub
 
+    <Fact>
+    Public Sub JoiningSelectedRowsDrawsALineBetweenNeighboursAndCanBeUndone()
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
+                               Grid.Rows(0).Selected = True
+                               Grid.Rows(1).Selected = True
+                               Grid.Rows(2).Selected = True
+                               Click("UnePt")
+                               Dim lines = doc.ModelSpace.OfType(Of AcadLine)().ToList()
+                               Assert.Equal(2, lines.Count)
+                               Assert.Equal({10.0, 30.0, 30.0, 50.0}, lines.SelectMany(Function(l) {l.StartPoint(0), l.EndPoint(0)}).OrderBy(Function(x) x))
+                               Assert.All(lines, Sub(l) Assert.Equal(0.0, l.StartPoint(2)))
+                               Click("DelLines")
+                               Assert.Empty(doc.ModelSpace.OfType(Of AcadLine)())
+                           End Sub,
+                           Sub(f) CType(f, FrmLinPt).CmbOK.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub JoiningByDescriptionDrawsOnePolylineThroughThePointsOfEachChosenDescription()
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "PI"}, {"3", 50.0, 60.0, 3.0, "BM"}, {"4", 70.0, 80.0, 4.0, "PI"})
+                               Click("UnePtDesc")
+                               Dim polyline = Assert.Single(doc.ModelSpace.OfType(Of AcadLWPolyline)())
+                               Assert.Equal({10.0, 20.0, 30.0, 40.0, 70.0, 80.0}, polyline.Coordinates.OrderBy(Function(x) x))
+                           End Sub,
+                           Sub(f)
+                               Dim lines = CType(f, FrmLinPt)
+                               Assert.Equal({"PI"}, lines.LstCve1.Items.Cast(Of String)())
+                               lines.CmbL1L2All.PerformClick()
+                               CType(lines.Controls.Find("OptDibPol", True)(0), RadioButton).PerformClick()
+                               lines.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
 End Class
