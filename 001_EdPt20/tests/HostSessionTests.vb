@@ -51,11 +51,14 @@ Public Class HostSessionTests
     ' Answers every modal form the plug-in opens while the action runs, so a test never waits on a
     ' user: the plug-in's own dialogs go to dialog when given, a message box gets Yes (or is
     ' closed), another dialog is accepted.
+    Private Shared ReadOnly Answered As New List(Of String)
+
     Private Shared Sub DismissingMessages(action As Action, Optional dialog As Action(Of Form) = Nothing)
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(m) m.Modal).ToList()
                                    If dialog IsNot Nothing AndAlso f.GetType().Assembly Is GetType(Tabpt).Assembly Then dialog(f) : Continue For
+                                   Answered.Add(f.Text)
                                    Dim yes = f.Controls.Find("accept", True).Concat(f.Controls.OfType(Of Button)().Where(Function(b) b.Text.Replace("&", "") = "Yes")).OfType(Of Button)().FirstOrDefault()
                                    If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
                                Next
@@ -65,7 +68,7 @@ Public Class HostSessionTests
             action()
         Finally
             t.Dispose()
-            Table.Close()
+            Table?.Close()
         End Try
     End Sub
 
@@ -81,6 +84,9 @@ Public Class HostSessionTests
                                Assert.Equal(2, CType(Table, Tabpt).ProgressBar1.Value)
                                Assert.True(Grid.Rows(1).Selected)
                                Assert.False(Grid.Rows(0).Selected)
+                               doc.SendCommand("(SetTopRow) (BackGC 1 T) ")
+                               Assert.True(Grid.Rows(0).Selected AndAlso Grid.Rows(1).Selected)
+                               Assert.Equal(Color.LightYellow, Grid.Rows(0).Cells(3).Style.BackColor)
                                Assert.Empty(doc.Lisp.UndefinedCalls)
                            End Sub)
     End Sub
@@ -209,6 +215,40 @@ Public Class HostSessionTests
                                lines.CmbL1L2All.PerformClick()
                                CType(lines.Controls.Find("OptDibPol", True)(0), RadioButton).PerformClick()
                                lines.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HostHidesShowsAndUnloadsTheTableThenReportsThatNothingIsLoaded()
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"})
+                               Dim host As New EdPt20.Application()
+                               Table.Hide()
+                               host.UnHideEdPt()
+                               Assert.True(Table.Visible)
+                               host.UnloadEdPt()
+                               Assert.Null(Table)
+                               Answered.Clear()
+                               doc.SendCommand("(ShowEdPt) ")
+                               Assert.Equal({"Editor de puntos"}, Answered)
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ValidationPadsPointNumbersAndLeavesTheTableSortedByNumber()
+        DismissingMessages(Sub()
+                               Load({"12", 10.0, 20.0, 1.0, "PI"}, {"3", 30.0, 40.0, 2.0, "BM"}, {"1", 50.0, 60.0, 3.0, "PC"})
+                               doc.SendCommand("(ValDatPtEd) ")
+                               Assert.Equal({" 1", " 3", "12"}, Grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SortingTheDescriptionColumnBreaksTiesByPointNumber()
+        DismissingMessages(Sub()
+                               Load({"2", 10.0, 20.0, 1.0, "PI"}, {"1", 30.0, 40.0, 2.0, "PI"}, {"3", 50.0, 60.0, 3.0, "BM"})
+                               Grid.Sort(Grid.Columns(4), System.ComponentModel.ListSortDirection.Ascending)
+                               Assert.Equal({"3", "1", "2"}, Grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
                            End Sub)
     End Sub
 

@@ -171,6 +171,7 @@ namespace Autodesk.AutoCAD.Interop
 
         private object Eval(object x)
         {
+            if (x == T) return T;
             if (x is LispSymbol) return GetSymbol(((LispSymbol)x).Name);
             var list = x as List<object>;
             if (list == null) return x;
