@@ -49,18 +49,31 @@ Public Class HostSessionTests
     End Property
 
     ' Answers every modal form the plug-in opens while the action runs, so a test never waits on a
-    ' user: the plug-in's own dialogs go to dialog when given, a message box gets Yes (or is
-    ' closed), another dialog is accepted.
+    ' user: a file dialog gets FileAnswer, the plug-in's own dialogs go to dialog when given, a
+    ' message box gets Yes (or is closed), another dialog is accepted. Each form is answered once,
+    ' outside the timer's tick, so that the forms an answer opens are answered in turn.
     Private Shared ReadOnly Answered As New List(Of String)
+    Private Shared FileAnswer As String
 
     Private Shared Sub DismissingMessages(action As Action, Optional dialog As Action(Of Form) = Nothing)
         Dim t As New Timer With {.Interval = 200}
+        Dim answering As New HashSet(Of Form)
         AddHandler t.Tick, Sub()
-                               For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(m) m.Modal).ToList()
-                                   If dialog IsNot Nothing AndAlso f.GetType().Assembly Is GetType(Tabpt).Assembly Then dialog(f) : Continue For
+                               For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(m) m.Modal AndAlso Not answering.Contains(m)).ToList()
+                                   answering.Add(f)
                                    Answered.Add(f.Text)
-                                   Dim yes = f.Controls.Find("accept", True).Concat(f.Controls.OfType(Of Button)().Where(Function(b) b.Text.Replace("&", "") = "Yes")).OfType(Of Button)().FirstOrDefault()
-                                   If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
+                                   f.BeginInvoke(Sub()
+                                       Dim fileLabel = f.Controls.OfType(Of Label)().FirstOrDefault(Function(l) l.Text = "File name:")
+                                       If fileLabel IsNot Nothing Then
+                                           f.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - fileLabel.Top)).First().Text = FileAnswer
+                                           f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                                       ElseIf dialog IsNot Nothing AndAlso f.GetType().Assembly Is GetType(Tabpt).Assembly Then
+                                           dialog(f)
+                                       Else
+                                           Dim yes = f.Controls.Find("accept", True).Concat(f.Controls.OfType(Of Button)().Where(Function(b) b.Text.Replace("&", "") = "Yes")).OfType(Of Button)().FirstOrDefault()
+                                           If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
+                                       End If
+                                   End Sub)
                                Next
                            End Sub
         t.Start()
@@ -249,6 +262,46 @@ Public Class HostSessionTests
                                Load({"2", 10.0, 20.0, 1.0, "PI"}, {"1", 30.0, 40.0, 2.0, "PI"}, {"3", 50.0, 60.0, 3.0, "BM"})
                                Grid.Sort(Grid.Columns(4), System.ComponentModel.ListSortDirection.Ascending)
                                Assert.Equal({"3", "1", "2"}, Grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SymbolSettingsSavedToAConfigurationFileAreReadBackAndInsertedByDescription()
+        doc.Blocks.Add(New Double() {0, 0, 0}, "PTO")
+        FileAnswer = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dpt")
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PI"})
+                               Click("InsBlkPtDesc")
+                               Assert.Equal("***DATPT", IO.File.ReadLines(FileAnswer).First())
+                               Dim refs = doc.ModelSpace.OfType(Of AcadBlockReference)().ToList()
+                               Assert.Equal({10.0, 50.0}, refs.Select(Function(b) b.InsertionPoint(0)).OrderBy(Function(x) x))
+                               Assert.All(refs, Sub(b) Assert.Equal(0.5, b.XScaleFactor))
+                           End Sub,
+                           Sub(f)
+                               Dim blocks = CType(f, FrmBlkPt)
+                               blocks.LstCve1.ClearSelected()
+                               blocks.LstCve1.SelectedItem = "PI"
+                               blocks.CmbL1L2.PerformClick()
+                               blocks.LstBlk.SelectedItem = "PTO"
+                               blocks.TxbEscX.Text = "0.5"
+                               blocks.TxbEscX.Focus()
+                               blocks.TxbEscY.Focus()
+                               CType(blocks.Toolbar1.Items("Save"), ToolStripButton).PerformClick()
+                               blocks.CmbL2L1All.PerformClick()
+                               blocks.LstBlk.SelectedItem = Nothing
+                               CType(blocks.Toolbar1.Items("Open"), ToolStripButton).PerformClick()
+                               Assert.Equal({"PI"}, blocks.LstCve2.Items.Cast(Of String)())
+                               blocks.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportingTheTableWritesItsVisibleColumnsToTheChosenFile()
+        FileAnswer = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".csv")
+        DismissingMessages(Sub()
+                               Load({"1", 10.5, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               Click("Exptab")
+                               Assert.Equal({"1,10.5,20,1,PI,PUNTOS", "2,30,40,2,BM,PUNTOS"}, IO.File.ReadAllLines(FileAnswer))
                            End Sub)
     End Sub
 
