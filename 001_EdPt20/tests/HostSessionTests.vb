@@ -305,4 +305,42 @@ Public Class HostSessionTests
                            End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ChoosingAColourAndALayerInTheLineDialogAppliesThemToTheLines()
+        doc.Lisp.ColorDialogAnswer = 3
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               Grid.Rows(0).Selected = True
+                               Grid.Rows(1).Selected = True
+                               Click("UnePt")
+                               Dim line = Assert.Single(doc.ModelSpace.OfType(Of AcadLine)())
+                               Assert.Equal(3, line.color)
+                               Assert.Equal("PUNTOS", line.Layer)
+                           End Sub,
+                           Sub(f)
+                               Dim lines = CType(f, FrmLinPt)
+                               lines.CmbSelColor.PerformClick()
+                               Assert.Equal(Color.FromArgb(255, 0, 255, 0), lines.CmbSelColor.BackColor)
+                               lines.CboLayer.SelectedItem = "PUNTOS"
+                               lines.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ShowingSelectedRowsInTheDrawingHandsTheirPointsToTheHostAndPickingPointsHandsBack()
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               Grid.Rows(1).Selected = True
+                               Click("SelRows")
+                               Assert.False(Table.Visible)
+                               Dim handedOn = Assert.Single(CType(doc.Lisp.Evaluate("*-l-*"), Object()))
+                               Assert.Equal({30.0, 40.0}, CType(handedOn, Object()).Select(Function(v) CDbl(v)))
+                               Assert.Contains("(locptseled *-l-*) ", doc.CommandLog)
+                               Table.Show()
+                               Click("SelPts")
+                               Assert.False(Table.Visible)
+                               Assert.Contains("(locptsel) ", doc.CommandLog)
+                           End Sub)
+    End Sub
+
 End Class

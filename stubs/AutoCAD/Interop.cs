@@ -47,12 +47,12 @@ namespace Autodesk.AutoCAD.Interop
         public AcadPreferences Preferences { get; private set; }
         public string Path { get; set; }
         public string Caption { get { return "AutoCAD - [" + ActiveDocument.Name + "]"; } }
-        /// <summary>The host's main window, created hidden on first use, so forms can be owned by it.</summary>
+        /// <summary>The host's main window, shown minimized on first use, so forms can be owned by it and AppActivate finds it.</summary>
         public System.Windows.Forms.Form MainWindow
         {
             get
             {
-                if (window == null) window = new System.Windows.Forms.Form { Text = Caption, ShowInTaskbar = false };
+                if (window == null) { window = new System.Windows.Forms.Form { Text = Caption, ShowInTaskbar = false, WindowState = System.Windows.Forms.FormWindowState.Minimized }; window.Show(); }
                 return window;
             }
         }
