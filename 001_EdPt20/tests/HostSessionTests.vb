@@ -48,10 +48,15 @@ Public Class HostSessionTests
         End Get
     End Property
 
+    Private Shared Sub Click(name As String)
+        CType(CType(Table, Tabpt).ToolStrip1.Items(name), ToolStripButton).PerformClick()
+    End Sub
+
     ' Answers every modal form the plug-in opens while the action runs, so a test never waits on a
     ' user: a file dialog gets FileAnswer, the plug-in's own dialogs go to dialog when given, a
     ' message box gets Yes (or is closed), another dialog is accepted. Each form is answered once,
-    ' outside the timer's tick, so that the forms an answer opens are answered in turn.
+    ' outside the timer's tick, so that the forms an answer opens are answered in turn. Answers
+    ' only record what they see; the tests assert it afterwards, where a failure ends the test.
     Private Shared ReadOnly Answered As New List(Of String)
     Private Shared FileAnswer As String
 
@@ -166,10 +171,6 @@ Public Class HostSessionTests
                            End Sub)
     End Sub
 
-    Private Shared Sub Click(name As String)
-        CType(CType(Table, Tabpt).ToolStrip1.Items(name), ToolStripButton).PerformClick()
-    End Sub
-
     <Fact>
     Public Sub InsertingABlockOnSelectedRowsPlacesOneReferencePerPointAndCanBeUndone()
         Dim dib = BitConverter.GetBytes(40).Concat(BitConverter.GetBytes(2)).Concat(BitConverter.GetBytes(2)).Concat(BitConverter.GetBytes(1S)).Concat(BitConverter.GetBytes(24S)).Concat(New Byte(39) {}).ToArray()
@@ -216,15 +217,17 @@ Public Class HostSessionTests
 
     <Fact>
     Public Sub JoiningByDescriptionDrawsOnePolylineThroughThePointsOfEachChosenDescription()
+        Dim offered As String() = Nothing
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "PI"}, {"3", 50.0, 60.0, 3.0, "BM"}, {"4", 70.0, 80.0, 4.0, "PI"})
                                Click("UnePtDesc")
+                               Assert.Equal({"PI"}, offered)
                                Dim polyline = Assert.Single(doc.ModelSpace.OfType(Of AcadLWPolyline)())
                                Assert.Equal({10.0, 20.0, 30.0, 40.0, 70.0, 80.0}, polyline.Coordinates.OrderBy(Function(x) x))
                            End Sub,
                            Sub(f)
                                Dim lines = CType(f, FrmLinPt)
-                               Assert.Equal({"PI"}, lines.LstCve1.Items.Cast(Of String)())
+                               offered = lines.LstCve1.Items.Cast(Of String)().ToArray()
                                lines.CmbL1L2All.PerformClick()
                                CType(lines.Controls.Find("OptDibPol", True)(0), RadioButton).PerformClick()
                                lines.CmbOK.PerformClick()
@@ -269,9 +272,11 @@ Public Class HostSessionTests
     Public Sub SymbolSettingsSavedToAConfigurationFileAreReadBackAndInsertedByDescription()
         doc.Blocks.Add(New Double() {0, 0, 0}, "PTO")
         FileAnswer = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dpt")
+        Dim readBack As String() = Nothing
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PI"})
                                Click("InsBlkPtDesc")
+                               Assert.Equal({"PI"}, readBack)
                                Assert.Equal("***DATPT", IO.File.ReadLines(FileAnswer).First())
                                Dim refs = doc.ModelSpace.OfType(Of AcadBlockReference)().ToList()
                                Assert.Equal({10.0, 50.0}, refs.Select(Function(b) b.InsertionPoint(0)).OrderBy(Function(x) x))
@@ -290,7 +295,7 @@ Public Class HostSessionTests
                                blocks.CmbL2L1All.PerformClick()
                                blocks.LstBlk.SelectedItem = Nothing
                                CType(blocks.Toolbar1.Items("Open"), ToolStripButton).PerformClick()
-                               Assert.Equal({"PI"}, blocks.LstCve2.Items.Cast(Of String)())
+                               readBack = blocks.LstCve2.Items.Cast(Of String)().ToArray()
                                blocks.CmbOK.PerformClick()
                            End Sub)
     End Sub
@@ -308,11 +313,13 @@ Public Class HostSessionTests
     <Fact>
     Public Sub ChoosingAColourAndALayerInTheLineDialogAppliesThemToTheLines()
         doc.Lisp.ColorDialogAnswer = 3
+        Dim swatch As Color
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
                                Grid.Rows(0).Selected = True
                                Grid.Rows(1).Selected = True
                                Click("UnePt")
+                               Assert.Equal(Color.FromArgb(255, 0, 255, 0), swatch)
                                Dim line = Assert.Single(doc.ModelSpace.OfType(Of AcadLine)())
                                Assert.Equal(3, line.color)
                                Assert.Equal("PUNTOS", line.Layer)
@@ -320,7 +327,7 @@ Public Class HostSessionTests
                            Sub(f)
                                Dim lines = CType(f, FrmLinPt)
                                lines.CmbSelColor.PerformClick()
-                               Assert.Equal(Color.FromArgb(255, 0, 255, 0), lines.CmbSelColor.BackColor)
+                               swatch = lines.CmbSelColor.BackColor
                                lines.CboLayer.SelectedItem = "PUNTOS"
                                lines.CmbOK.PerformClick()
                            End Sub)
