@@ -216,6 +216,27 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub JoiningSelectedRowsAsAClosed3DPolylineKeepsTheirElevations()
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
+                               Grid.Rows(0).Selected = True
+                               Grid.Rows(1).Selected = True
+                               Grid.Rows(2).Selected = True
+                               Click("UnePt")
+                               Dim polyline = Assert.Single(doc.ModelSpace.OfType(Of Acad3DPolyline)())
+                               Assert.True(polyline.Closed)
+                               Assert.Equal({1.0, 2.0, 3.0}, {polyline.Coordinates(2), polyline.Coordinates(5), polyline.Coordinates(8)}.OrderBy(Function(z) z))
+                           End Sub,
+                           Sub(f)
+                               Dim lines = CType(f, FrmLinPt)
+                               CType(lines.Controls.Find("OptDib3DPol", True)(0), RadioButton).PerformClick()
+                               lines.ChkElev.Checked = True
+                               lines.ChkClosePol.CheckState = CheckState.Checked
+                               lines.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub JoiningByDescriptionDrawsOnePolylineThroughThePointsOfEachChosenDescription()
         Dim offered As String() = Nothing
         DismissingMessages(Sub()
