@@ -151,6 +151,9 @@ Public Class FrmBlkPt
                 ' to the error message.
                 datp = bd.Datp
                 bd.blkName = blkName
+                bd.Color = gBlkDat(0).Color
+                bd.LineType = gBlkDat(0).LineType
+                bd.Layer = gBlkDat(0).Layer
                 bd.bEsc = gBlkDat(0).bEsc
                 bd.EscXYZ(0) = gBlkDat(0).EscXYZ(0)
                 bd.EscXYZ(1) = gBlkDat(0).EscXYZ(1)
@@ -312,6 +315,7 @@ MsgOK_Err:
         ' assigned.
         If blkDat.Color <> 256 Then blk.color = blkDat.Color
         blk.Linetype = blkDat.LineType
+        blk.Layer = blkDat.Layer
 
         ' Grows the array to index i while keeping earlier slots, so callers must pass increasing
         ' indices starting at 0.
@@ -421,7 +425,10 @@ MsgOK_Err:
     End Sub
 
     Private Sub ImgLtypeDialog_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImgLtypeDialog.Click
-
+        ' Opens the host's line type manager, as the layer image opens the layer manager.
+        cadApp.ActiveDocument.SendCommand("(progn (initdia)(command " & Chr(34) & "_linetype" & Chr(34) & ")(princ)) ")
+        ClearCmdLine()
+        LoadLineTypes()
     End Sub
 
 

@@ -397,7 +397,10 @@ Err_frmLinPt_Load:
     End Sub
     ' Desplegamos el cuadro de diálogo de tipos de línea
     Private Sub ImgLtypeDialog_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImgLtypeDialog.Click
-
+        ' Opens the host's line type manager, as the layer image opens the layer manager.
+        cadApp.ActiveDocument.SendCommand("(progn (initdia)(command ""_linetype"")(princ)) ")
+        ClearCmdLine()
+        LoadLineTypes()
     End Sub
     ' Seleccionamos una clave del segundo lstbox
     Private Sub LstCve2_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LstCve2.SelectedIndexChanged

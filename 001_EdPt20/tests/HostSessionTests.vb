@@ -355,6 +355,35 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub TheLayerAndLineTypeImagesOpenTheHostManagersAndWhatIsChosenReachesEveryLineAndBlock()
+        doc.Blocks.Add(New Double() {0, 0, 0}, "PTO")
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               Grid.Rows(0).Selected = True
+                               Grid.Rows(1).Selected = True
+                               Click("UnePt")
+                               Click("InsBlkPtSel")
+                               Dim line = Assert.Single(doc.ModelSpace.OfType(Of AcadLine)())
+                               Assert.Equal({"NUEVAFrmLinPt", "DASHEDFrmLinPt"}, {line.Layer, line.Linetype})
+                               Assert.All(doc.ModelSpace.OfType(Of AcadBlockReference)(), Sub(b) Assert.Equal({"NUEVAFrmBlkPt", "DASHEDFrmBlkPt"}, {b.Layer, b.Linetype}))
+                               Assert.Equal(2, doc.CommandLog.Where(Function(c) c.Contains("(command ""_layer"")")).Count())
+                               Assert.Equal(2, doc.CommandLog.Where(Function(c) c.Contains("(command ""_linetype"")")).Count())
+                           End Sub,
+                           Sub(f)
+                               ' What the user makes in the host's managers, which the stand-in does not draw.
+                               doc.Layers.Add("NUEVA" & f.Name)
+                               doc.Linetypes.Add("DASHED" & f.Name)
+                               For Each image In {"ImgLayerDialog", "ImgLtypeDialog"}
+                                   GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.Controls.Find(image, True)(0), {EventArgs.Empty})
+                               Next
+                               CType(f.Controls.Find("CboLayer", True)(0), ComboBox).SelectedItem = "NUEVA" & f.Name
+                               CType(f.Controls.Find("CboLineType", True)(0), ComboBox).SelectedItem = "DASHED" & f.Name
+                               If TypeOf f Is FrmBlkPt Then CType(f, FrmBlkPt).LstBlk.SelectedItem = "PTO"
+                               CType(f.Controls.Find("CmbOK", True)(0), Button).PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ShowingSelectedRowsInTheDrawingHandsTheirPointsToTheHostAndPickingPointsHandsBack()
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
