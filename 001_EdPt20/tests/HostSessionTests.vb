@@ -198,6 +198,34 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub FittingABlockScalesItToTheGivenWidthAndHeightAndRefusesAZeroWidth()
+        doc.Blocks.Add(New Double() {0, 0, 0}, "PTO").MaxPoint = New Double() {2, 3, 0}
+        Dim refused As String = Nothing
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"})
+                               Grid.Rows(0).Selected = True
+                               Click("InsBlkPtSel")
+                               Assert.Equal("1", refused)
+                               Dim block = Assert.Single(doc.ModelSpace.OfType(Of AcadBlockReference)())
+                               Assert.Equal({2.0, 2.0, 1.0}, {block.XScaleFactor, block.YScaleFactor, block.ZScaleFactor})
+                           End Sub,
+                           Sub(f)
+                               Dim blocks = CType(f, FrmBlkPt)
+                               Dim leave = GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                               blocks.LstBlk.SelectedItem = "PTO"
+                               CType(blocks.Controls.Find("OptUnits", True)(0), RadioButton).PerformClick()
+                               blocks.TxbWide.Text = "0"
+                               leave.Invoke(blocks.TxbWide, {EventArgs.Empty})
+                               refused = blocks.TxbWide.Text
+                               blocks.TxbWide.Text = "4"
+                               leave.Invoke(blocks.TxbWide, {EventArgs.Empty})
+                               blocks.TxbHeight.Text = "6"
+                               leave.Invoke(blocks.TxbHeight, {EventArgs.Empty})
+                               blocks.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub JoiningSelectedRowsDrawsALineBetweenNeighboursAndCanBeUndone()
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
