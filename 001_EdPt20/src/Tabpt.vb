@@ -531,8 +531,8 @@ Err_Form_Unload:
     ''' <summary>
     ''' Deletes points from the drawing and from the grid. With no duplicates flagged, or with
     ''' gDelPtOpt still 0 after gfrmDelptOpt closes, it deletes the selected rows' points together
-    ''' with their texts. A nonzero gDelPtOpt skips that per-row deletion and runs DelPtCoordRep and
-    ''' DelPtNumRep instead. Afterwards duplicates are re-marked and rows renumbered, and the form
+    ''' with their texts. A nonzero gDelPtOpt skips that per-row deletion and runs DelPtCoordRep for
+    ''' its bit 1 and DelPtNumRep for its bit 2 instead. Afterwards duplicates are re-marked and rows renumbered, and the form
     ''' closes once no points remain.
     ''' </summary>
     Private Sub DelDatPt()
@@ -629,8 +629,8 @@ Err_Form_Unload:
 
         ' Coordinate duplicates are removed before number duplicates, so a point duplicated both
         ' ways is taken out by the first pass and not looked up again.
-        If gDelPtOpt <> 0 Then Call DelPtCoordRep()
-        If gDelPtOpt <> 0 Then Call DelPtNumRep()
+        If gDelPtOpt And 1 Then Call DelPtCoordRep()
+        If gDelPtOpt And 2 Then Call DelPtNumRep()
 
         ' With rows left, red marks are cleared and ValData repaints any duplicates that remain.
         ' Only the duplicate path reapplies the user's sort, since its removal passes re-sorted

@@ -54,9 +54,10 @@ Public Class HostSessionTests
 
     ' Answers every modal form the plug-in opens while the action runs, so a test never waits on a
     ' user: a file dialog gets FileAnswer, the plug-in's own dialogs go to dialog when given, a
-    ' message box gets Yes (or is closed), another dialog is accepted. Each form is answered once,
-    ' outside the timer's tick, so that the forms an answer opens are answered in turn. Answers
-    ' only record what they see; the tests assert it afterwards, where a failure ends the test.
+    ' message box gets Yes (or is closed), another dialog is accepted. Each form is answered once
+    ' each time it is shown, outside the timer's tick, so that the forms an answer opens are
+    ' answered in turn. Answers only record what they see; the tests assert it afterwards, where a
+    ' failure ends the test.
     Private Shared ReadOnly Answered As New List(Of String)
     Private Shared FileAnswer As String
 
@@ -66,6 +67,7 @@ Public Class HostSessionTests
         AddHandler t.Tick, Sub()
                                For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(m) m.Modal AndAlso Not answering.Contains(m)).ToList()
                                    answering.Add(f)
+                                   AddHandler f.FormClosed, Sub() answering.Remove(f)
                                    Answered.Add(f.Text)
                                    f.BeginInvoke(Sub()
                                        Dim fileLabel = f.Controls.OfType(Of Label)().FirstOrDefault(Function(l) l.Text = "File name:")
@@ -168,6 +170,27 @@ Public Class HostSessionTests
                                Assert.Equal({False, True, False, True}, pts.Select(Function(p) p.Deleted))
                                Assert.Equal(2, Grid.Rows.Count)
                                Assert.Equal(6, doc.ModelSpace.Count)
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingRepeatsTakesOnlyTheTickedKindAndCancellingDeletesNothing()
+        Dim opened = 0
+        DismissingMessages(Sub()
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 10.0, 20.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"}, {"3", 70.0, 80.0, 4.0, "PT"})
+                               doc.SendCommand("(ValDatPtEd) ")
+                               Click("DelPt")
+                               Assert.All(pts, Sub(p) Assert.False(p.Deleted))
+                               Click("DelPt")
+                               Assert.Equal({False, False, False, True}, pts.Select(Function(p) p.Deleted))
+                               Assert.Equal(3, Grid.Rows.Count)
+                           End Sub,
+                           Sub(f)
+                               Dim options = CType(f, DelptOpt)
+                               opened += 1
+                               If opened = 1 Then options.cancel.PerformClick() : Return
+                               options.repcoord.CheckState = CheckState.Unchecked
+                               options.accept.PerformClick()
                            End Sub)
     End Sub
 
