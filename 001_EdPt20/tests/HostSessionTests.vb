@@ -149,6 +149,19 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub ClosingTheTableWithAnEditOffersToWriteItToThePoint()
+        DismissingMessages(Sub()
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"})
+                               Grid.CurrentCell = Grid.Rows(0).Cells(1)
+                               Grid.BeginEdit(True)
+                               Grid.EditingControl.Text = "15"
+                               Grid.CurrentCell = Grid.Rows(0).Cells(0)
+                               CType(Table, Tabpt).Accept.PerformClick()
+                               Assert.Equal({15.0, 20.0, 1.0}, CType(pts(0).Coordinates, Double()))
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DeletingSelectedRowsErasesTheirPointsAndTexts()
         DismissingMessages(Sub()
                                Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
