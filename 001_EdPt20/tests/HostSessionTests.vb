@@ -234,6 +234,33 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub ScaleOffsetAndRotationReachEveryBlockAndAnOffsetThatIsNoNumberIsRefused()
+        doc.Blocks.Add(New Double() {0, 0, 0}, "PTO")
+        Dim refused As String = Nothing
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               Grid.Rows(0).Selected = True
+                               Grid.Rows(1).Selected = True
+                               Click("InsBlkPtSel")
+                               Assert.Equal("0", refused)
+                               Dim refs = doc.ModelSpace.OfType(Of AcadBlockReference)().OrderBy(Function(b) b.InsertionPoint(0)).ToList()
+                               Assert.Equal({10.0, 20.5, 1.0, 30.0, 40.5, 2.0}, refs.SelectMany(Function(b) b.InsertionPoint))
+                               Assert.All(refs, Sub(b) Assert.Equal({2.0, 3.0, 1.0, 1.5}, {b.XScaleFactor, b.YScaleFactor, b.ZScaleFactor, b.Rotation}))
+                           End Sub,
+                           Sub(f)
+                               Dim blocks = CType(f, FrmBlkPt)
+                               Dim leave = GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                               blocks.LstBlk.SelectedItem = "PTO"
+                               For Each entry In {(blocks.TxbEscX, "2"), (blocks.TxbEscY, "3"), (blocks.TxbOffX, "abc"), (blocks.TxbOffY, "0.5"), (blocks.TxbRot, "1.5")}
+                                   entry.Item1.Text = entry.Item2
+                                   leave.Invoke(entry.Item1, {EventArgs.Empty})
+                               Next
+                               refused = blocks.TxbOffX.Text
+                               blocks.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FittingABlockScalesItToTheGivenWidthAndHeightAndRefusesAZeroWidth()
         doc.Blocks.Add(New Double() {0, 0, 0}, "PTO").MaxPoint = New Double() {2, 3, 0}
         Dim refused As String = Nothing
