@@ -1367,8 +1367,9 @@ Err_Loop:
                 End If
             End If
         ElseIf col = 6 Then
-            ' Layer column: a blank name, or one that LayerExist can't find in the drawing, is
-            ' rejected.
+            ' Layer column: a typed blank name, or one that LayerExist can't find in the drawing,
+            ' is rejected.
+            cellval = e.FormattedValue
             If Trim(cellval) = "" Then
                 MsgBox("Dato no válido.", , "Editor de Puntos")
                 e.Cancel = True

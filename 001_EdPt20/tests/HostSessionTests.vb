@@ -149,6 +149,28 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub ALayerThatTheDrawingLacksIsRefusedAndAnExistingOneIsWrittenToThePoint()
+        doc.Layers.Add("OTRA")
+        DismissingMessages(Sub()
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"})
+                               Answered.Clear()
+                               Grid.CurrentCell = Grid.Rows(0).Cells(5)
+                               Grid.BeginEdit(True)
+                               Grid.EditingControl.Text = "NOEXISTE"
+                               Grid.CurrentCell = Grid.Rows(0).Cells(1)
+                               Assert.Equal({"Editor de Puntos"}, Answered)
+                               Assert.Equal(5, Grid.CurrentCell.ColumnIndex)
+                               Grid.EditingControl.Text = "OTRA"
+                               Grid.CurrentCell = Grid.Rows(0).Cells(1)
+                               Grid.BeginEdit(True)
+                               Grid.EditingControl.Text = "15"
+                               Grid.CurrentCell = Grid.Rows(0).Cells(0)
+                               Click("ActualPt")
+                               Assert.Equal("OTRA", pts(0).Layer)
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ClosingTheTableWithAnEditOffersToWriteItToThePoint()
         DismissingMessages(Sub()
                                Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"})
