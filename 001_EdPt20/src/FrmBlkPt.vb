@@ -69,11 +69,10 @@ Public Class FrmBlkPt
         ' fail.
         If LstCve1.Items.Count <= 0 Then Exit Sub
         Dim i As Integer
-        ' Reads each item by making it the selected index and taking the list's Text, then clears
-        ' the whole source list after the loop.
+        ' Copies every item across in order, then clears the whole source list after the loop.
         For i = 0 To LstCve1.Items.Count - 1
             LstCve1.SelectedIndex = i
-            LstCve2.Items.Add(LstCve1.Text)
+            LstCve2.Items.Add(LstCve1.Items(i))
         Next i
         LstCve1.Items.Clear()
 

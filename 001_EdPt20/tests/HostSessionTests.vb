@@ -403,6 +403,29 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub MovingEveryDescriptionAcrossInsertsTheSymbolOfEachOnItsPoints()
+        doc.Blocks.Add(New Double() {0, 0, 0}, "PTO")
+        doc.Blocks.Add(New Double() {0, 0, 0}, "BANCO")
+        Dim chosen As String() = Nothing
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PI"})
+                               Click("InsBlkPtDesc")
+                               Assert.Equal({"BM", "PI"}, chosen)
+                               Assert.Equal({"PTO", "BANCO", "PTO"}, doc.ModelSpace.OfType(Of AcadBlockReference)().OrderBy(Function(b) b.InsertionPoint(0)).Select(Function(b) b.Name))
+                           End Sub,
+                           Sub(f)
+                               Dim blocks = CType(f, FrmBlkPt)
+                               blocks.CmbL1L2All.PerformClick()
+                               chosen = blocks.LstCve2.Items.Cast(Of String)().ToArray()
+                               blocks.LstCve2.SelectedItem = "BM"
+                               blocks.LstBlk.SelectedItem = "BANCO"
+                               blocks.LstCve2.SelectedItem = "PI"
+                               blocks.LstBlk.SelectedItem = "PTO"
+                               blocks.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SymbolSettingsSavedToAConfigurationFileAreReadBackAndInsertedByDescription()
         doc.Blocks.Add(New Double() {0, 0, 0}, "PTO")
         FileAnswer = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dpt")
