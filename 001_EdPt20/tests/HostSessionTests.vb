@@ -369,6 +369,34 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub LineSettingsSavedToAConfigurationFileAreReadBackAndDrawnByDescription()
+        FileAnswer = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dpt")
+        Dim readBack As String() = Nothing
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "PI"}, {"3", 50.0, 60.0, 3.0, "BM"}, {"4", 70.0, 80.0, 4.0, "BM"}, {"5", 90.0, 5.0, 5.0, "PI"})
+                               Click("UnePtDesc")
+                               Assert.Equal({"PI"}, readBack)
+                               Dim polyline = Assert.Single(doc.ModelSpace.OfType(Of Acad3DPolyline)())
+                               Assert.True(polyline.Closed)
+                               Assert.Equal(9, polyline.Coordinates.Length)
+                           End Sub,
+                           Sub(f)
+                               Dim lines = CType(f, FrmLinPt)
+                               lines.CmbL1L2All.PerformClick()
+                               lines.LstCve2.SelectedItem = "PI"
+                               CType(lines.Controls.Find("OptDib3DPol", True)(0), RadioButton).PerformClick()
+                               lines.ChkClosePol.CheckState = CheckState.Checked
+                               lines.LstCve2.SelectedItem = "BM"
+                               lines.CmbL2L1.PerformClick()
+                               lines.Save.PerformClick()
+                               lines.CmbL2L1All.PerformClick()
+                               lines.Open.PerformClick()
+                               readBack = lines.LstCve2.Items.Cast(Of String)().ToArray()
+                               lines.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub HostHidesShowsAndUnloadsTheTableThenReportsThatNothingIsLoaded()
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"})
