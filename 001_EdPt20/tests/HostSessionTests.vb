@@ -52,6 +52,12 @@ Public Class HostSessionTests
         CType(CType(Table, Tabpt).ToolStrip1.Items(name), ToolStripButton).PerformClick()
     End Sub
 
+    ' Raises a control's event as a user's click or leaving the box does, for controls that offer
+    ' no PerformClick.
+    Private Shared Sub Raise(target As Control, eventName As String)
+        GetType(Control).GetMethod("On" & eventName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+    End Sub
+
     ' Answers every modal form the plug-in opens while the action runs, so a test never waits on a
     ' user: a file dialog gets FileAnswer, the plug-in's own dialogs go to dialog when given, a
     ' message box gets Yes (or is closed), another dialog is accepted. Each form is answered once
@@ -271,11 +277,10 @@ Public Class HostSessionTests
                            End Sub,
                            Sub(f)
                                Dim blocks = CType(f, FrmBlkPt)
-                               Dim leave = GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                blocks.LstBlk.SelectedItem = "PTO"
                                For Each entry In {(blocks.TxbEscX, "2"), (blocks.TxbEscY, "3"), (blocks.TxbOffX, "abc"), (blocks.TxbOffY, "0.5"), (blocks.TxbRot, "1.5")}
                                    entry.Item1.Text = entry.Item2
-                                   leave.Invoke(entry.Item1, {EventArgs.Empty})
+                                   Raise(entry.Item1, "Leave")
                                Next
                                refused = blocks.TxbOffX.Text
                                blocks.CmbOK.PerformClick()
@@ -296,16 +301,15 @@ Public Class HostSessionTests
                            End Sub,
                            Sub(f)
                                Dim blocks = CType(f, FrmBlkPt)
-                               Dim leave = GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                blocks.LstBlk.SelectedItem = "PTO"
                                CType(blocks.Controls.Find("OptUnits", True)(0), RadioButton).PerformClick()
                                blocks.TxbWide.Text = "0"
-                               leave.Invoke(blocks.TxbWide, {EventArgs.Empty})
+                               Raise(blocks.TxbWide, "Leave")
                                refused = blocks.TxbWide.Text
                                blocks.TxbWide.Text = "4"
-                               leave.Invoke(blocks.TxbWide, {EventArgs.Empty})
+                               Raise(blocks.TxbWide, "Leave")
                                blocks.TxbHeight.Text = "6"
-                               leave.Invoke(blocks.TxbHeight, {EventArgs.Empty})
+                               Raise(blocks.TxbHeight, "Leave")
                                blocks.CmbOK.PerformClick()
                            End Sub)
     End Sub
@@ -538,7 +542,7 @@ Public Class HostSessionTests
                                doc.Layers.Add("NUEVA" & f.Name)
                                doc.Linetypes.Add("DASHED" & f.Name)
                                For Each image In {"ImgLayerDialog", "ImgLtypeDialog"}
-                                   GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.Controls.Find(image, True)(0), {EventArgs.Empty})
+                                   Raise(f.Controls.Find(image, True)(0), "Click")
                                Next
                                CType(f.Controls.Find("CboLayer", True)(0), ComboBox).SelectedItem = "NUEVA" & f.Name
                                CType(f.Controls.Find("CboLineType", True)(0), ComboBox).SelectedItem = "DASHED" & f.Name
