@@ -491,11 +491,12 @@ Public Class HostSessionTests
 
     <Fact>
     Public Sub ExportingTheTableWritesItsVisibleColumnsToTheChosenFile()
-        FileAnswer = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".csv")
+        FileAnswer = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
         DismissingMessages(Sub()
                                Load({"1", 10.5, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
                                Click("Exptab")
-                               Assert.Equal({"1,10.5,20,1,PI,PUNTOS", "2,30,40,2,BM,PUNTOS"}, IO.File.ReadAllLines(FileAnswer))
+                               Dim sheet = New NPOI.XSSF.UserModel.XSSFWorkbook(FileAnswer).GetSheetAt(0)
+                               Assert.Equal({"1 10.5 20 1 PI PUNTOS", "2 30 40 2 BM PUNTOS"}, {0, 1}.Select(Function(r) String.Join(" ", sheet.GetRow(r).Cells)))
                            End Sub)
     End Sub
 

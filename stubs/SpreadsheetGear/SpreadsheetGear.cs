@@ -1,6 +1,6 @@
 // Small replacement for the outside library SpreadsheetGear, which no registry serves: only the
 // members EdPt20 calls. A workbook view holds one sheet of cell values in memory and saves it as
-// comma-separated or Unicode (tab-separated) text; the Excel formats are not written here.
+// comma-separated or Unicode (tab-separated) text, or hands it to NPOI for the Excel formats.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -42,9 +42,20 @@ namespace SpreadsheetGear
 
         public void SaveAs(string fileName, FileFormat format)
         {
-            if (format != FileFormat.CSV && format != FileFormat.UnicodeText)
-                throw new NotSupportedException("This replacement writes only CSV and Unicode text.");
             var items = sheet.Cells.Items.Where(i => i.Value.Value != null).ToList();
+            if (format == FileFormat.OpenXMLWorkbook || format == FileFormat.Excel8)
+            {
+                NPOI.SS.UserModel.IWorkbook book = format == FileFormat.Excel8 ? (NPOI.SS.UserModel.IWorkbook)new NPOI.HSSF.UserModel.HSSFWorkbook() : new NPOI.XSSF.UserModel.XSSFWorkbook();
+                var page = book.CreateSheet("Sheet1");
+                foreach (var item in items)
+                {
+                    var cell = (page.GetRow(item.Key.Item1) ?? page.CreateRow(item.Key.Item1)).CreateCell(item.Key.Item2);
+                    if (item.Value.Value is string) cell.SetCellValue((string)item.Value.Value);
+                    else cell.SetCellValue(Convert.ToDouble(item.Value.Value, CultureInfo.InvariantCulture));
+                }
+                using (var file = File.Create(fileName)) book.Write(file);
+                return;
+            }
             int rows = items.Count == 0 ? 0 : items.Max(i => i.Key.Item1) + 1, cols = items.Count == 0 ? 0 : items.Max(i => i.Key.Item2) + 1;
             string sep = format == FileFormat.CSV ? "," : "\t";
             var text = new StringBuilder();
