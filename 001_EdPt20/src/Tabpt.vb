@@ -1379,6 +1379,11 @@ Err_Loop:
             If LayerExist(cellval) = False Then
                 MsgBox("Capa " & cellval & " no existe.", , "Editor de Puntos")
                 e.Cancel = True
+            ElseIf StrComp(cellval, gss.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) <> 0 Then
+                ' A new existing layer marks the row like the other columns, so EditDatPt writes it.
+                SetCellValue(row, 8, 1)
+                ToolStrip1.Items("ActualPt").Enabled = True
+                gModified = True
             End If
         Else 'otros datos
             ' Number and description are compared without regard to case, so a change in case

@@ -168,9 +168,6 @@ Public Class HostSessionTests
                                Assert.Equal(5, Grid.CurrentCell.ColumnIndex)
                                Grid.EditingControl.Text = "OTRA"
                                Grid.CurrentCell = Grid.Rows(0).Cells(1)
-                               Grid.BeginEdit(True)
-                               Grid.EditingControl.Text = "15"
-                               Grid.CurrentCell = Grid.Rows(0).Cells(0)
                                Click("ActualPt")
                                Assert.Equal("OTRA", pts(0).Layer)
                            End Sub)
