@@ -532,8 +532,8 @@ Err_Form_Unload:
     ''' Deletes points from the drawing and from the grid. With no duplicates flagged, or with
     ''' gDelPtOpt still 0 after gfrmDelptOpt closes, it deletes the selected rows' points together
     ''' with their texts. A nonzero gDelPtOpt skips that per-row deletion and runs DelPtCoordRep for
-    ''' its bit 1 and DelPtNumRep for its bit 2 instead. Afterwards duplicates are re-marked and rows renumbered, and the form
-    ''' closes once no points remain.
+    ''' its bit 1 and DelPtNumRep for its bit 2 instead. Afterwards duplicates are re-marked and rows
+    ''' renumbered, and the form closes once no points remain.
     ''' </summary>
     Private Sub DelDatPt()
         On Error Resume Next
