@@ -48,6 +48,12 @@ Public Class HostSessionTests
         End Get
     End Property
 
+    Private Shared Sub SelectRows(ParamArray rows() As Integer)
+        For Each r In rows
+            Grid.Rows(r).Selected = True
+        Next
+    End Sub
+
     Private Shared Sub Click(name As String)
         CType(CType(Table, Tabpt).ToolStrip1.Items(name), ToolStripButton).PerformClick()
     End Sub
@@ -191,7 +197,7 @@ Public Class HostSessionTests
         DismissingMessages(Sub()
                                Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
                                Dim count = doc.ModelSpace.Count
-                               Grid.Rows(1).Selected = True
+                               SelectRows(1)
                                Click("DelPt")
                                Assert.True(pts(1).Deleted)
                                Assert.Equal(count - 3, doc.ModelSpace.Count)
@@ -239,8 +245,7 @@ Public Class HostSessionTests
         Dim preview As Image = Nothing
         DismissingMessages(Sub()
                                Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
-                               Grid.Rows(0).Selected = True
-                               Grid.Rows(2).Selected = True
+                               SelectRows(0, 2)
                                Click("InsBlkPtSel")
                                Dim refs = doc.ModelSpace.OfType(Of AcadBlockReference)().ToList()
                                Assert.Equal(2, refs.Count)
@@ -264,8 +269,7 @@ Public Class HostSessionTests
         Dim refused As String = Nothing
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
-                               Grid.Rows(0).Selected = True
-                               Grid.Rows(1).Selected = True
+                               SelectRows(0, 1)
                                Click("InsBlkPtSel")
                                Assert.Equal("0", refused)
                                Dim refs = doc.ModelSpace.OfType(Of AcadBlockReference)().OrderBy(Function(b) b.InsertionPoint(0)).ToList()
@@ -290,7 +294,7 @@ Public Class HostSessionTests
         Dim refused As String = Nothing
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"})
-                               Grid.Rows(0).Selected = True
+                               SelectRows(0)
                                Click("InsBlkPtSel")
                                Assert.Equal("1", refused)
                                Dim block = Assert.Single(doc.ModelSpace.OfType(Of AcadBlockReference)())
@@ -315,9 +319,7 @@ Public Class HostSessionTests
     Public Sub JoiningSelectedRowsDrawsALineBetweenNeighboursAndCanBeUndone()
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
-                               Grid.Rows(0).Selected = True
-                               Grid.Rows(1).Selected = True
-                               Grid.Rows(2).Selected = True
+                               SelectRows(0, 1, 2)
                                Click("UnePt")
                                Dim lines = doc.ModelSpace.OfType(Of AcadLine)().ToList()
                                Assert.Equal(2, lines.Count)
@@ -333,9 +335,7 @@ Public Class HostSessionTests
     Public Sub JoiningSelectedRowsAsAClosed3DPolylineKeepsTheirElevations()
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
-                               Grid.Rows(0).Selected = True
-                               Grid.Rows(1).Selected = True
-                               Grid.Rows(2).Selected = True
+                               SelectRows(0, 1, 2)
                                Click("UnePt")
                                Dim polyline = Assert.Single(doc.ModelSpace.OfType(Of Acad3DPolyline)())
                                Assert.True(polyline.Closed)
@@ -503,8 +503,7 @@ Public Class HostSessionTests
         Dim swatch As Color
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
-                               Grid.Rows(0).Selected = True
-                               Grid.Rows(1).Selected = True
+                               SelectRows(0, 1)
                                Click("UnePt")
                                Assert.Equal(Color.FromArgb(255, 0, 255, 0), swatch)
                                Dim line = Assert.Single(doc.ModelSpace.OfType(Of AcadLine)())
@@ -525,8 +524,7 @@ Public Class HostSessionTests
         doc.Blocks.Add(New Double() {0, 0, 0}, "PTO")
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
-                               Grid.Rows(0).Selected = True
-                               Grid.Rows(1).Selected = True
+                               SelectRows(0, 1)
                                Click("UnePt")
                                Click("InsBlkPtSel")
                                Dim line = Assert.Single(doc.ModelSpace.OfType(Of AcadLine)())
@@ -553,7 +551,7 @@ Public Class HostSessionTests
     Public Sub ShowingSelectedRowsInTheDrawingHandsTheirPointsToTheHostAndPickingPointsHandsBack()
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
-                               Grid.Rows(1).Selected = True
+                               SelectRows(1)
                                Click("SelRows")
                                Assert.False(Table.Visible)
                                Dim handedOn = Assert.Single(CType(doc.Lisp.Evaluate("*-l-*"), Object()))
