@@ -71,7 +71,6 @@ Public Class FrmBlkPt
         Dim i As Integer
         ' Copies every item across in order, then clears the whole source list after the loop.
         For i = 0 To LstCve1.Items.Count - 1
-            LstCve1.SelectedIndex = i
             LstCve2.Items.Add(LstCve1.Items(i))
         Next i
         LstCve1.Items.Clear()
