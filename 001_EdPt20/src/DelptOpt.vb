@@ -4,8 +4,8 @@ Partial Public Class DelptOpt
 	Inherits System.Windows.Forms.Form
 	
 	''' <summary>
-	''' Builds gDelPtOpt as bit flags: repeated coordinates add 1 and repeated numbers add 2, so
-	''' both ticked gives 3 and neither gives 0.
+	''' Builds gDelPtOpt as bit flags: repeated coordinates add 1, repeated numbers add 2 and the
+	''' selected rows add 4, so both repeats ticked gives 3 and nothing ticked gives 0.
 	''' </summary>
 	Private Sub accept_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles accept.Click
 		
@@ -13,6 +13,7 @@ Partial Public Class DelptOpt
 		
 		If repcoord.CheckState = System.Windows.Forms.CheckState.Checked Then gDelPtOpt = 1
 		If repnum.CheckState = System.Windows.Forms.CheckState.Checked Then gDelPtOpt = gDelPtOpt + 2
+		If CheckBox1.CheckState = System.Windows.Forms.CheckState.Checked Then gDelPtOpt = gDelPtOpt + 4
 				
 		' gbAccept lets the caller tell acceptance from cancel, which sets it False.
 		gbAccept = True

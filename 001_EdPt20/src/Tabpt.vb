@@ -392,12 +392,12 @@ Err_Form_Unload:
                 dy = (XYZPt(1) - Pt(1))
                 dz = (XYZPt(2) - Pt(2))
 
-                ' XData slot 1 holds the point number and slot 3 the handle of the text showing
-                ' it; a handle of "0" means the point has no such text.
-                objT(1) = GetValueCell(i, 1)
+                ' XData slot 1 holds the point number, without PadTextNum's padding, and slot 3
+                ' the handle of the text showing it; a handle of "0" means the point has no such text.
+                objT(1) = LTrim(GetValueCell(i, 1))
                 If objT(3) <> "0" Then
                     Ttx = cadApp.ActiveDocument.HandleToObject(objT(3))
-                    Ttx.TextString = GetValueCell(i, 1)
+                    Ttx.TextString = objT(1)
                     Pt = Ttx.InsertionPoint
                     ' Texts move only when a coordinate changed; an edit to the number or
                     ' description alone leaves them in place.
@@ -530,9 +530,9 @@ Err_Form_Unload:
 
     ''' <summary>
     ''' Deletes points from the drawing and from the grid. With no duplicates flagged, or with
-    ''' gDelPtOpt still 0 after gfrmDelptOpt closes, it deletes the selected rows' points together
-    ''' with their texts. A nonzero gDelPtOpt skips that per-row deletion and runs DelPtCoordRep for
-    ''' its bit 1 and DelPtNumRep for its bit 2 instead. Afterwards duplicates are re-marked and rows
+    ''' gDelPtOpt 0 or its bit 4 set after gfrmDelptOpt closes, it deletes the selected rows' points
+    ''' together with their texts. It runs DelPtCoordRep for gDelPtOpt's bit 1 and DelPtNumRep for
+    ''' its bit 2. Afterwards duplicates are re-marked and rows
     ''' renumbered, and the form closes once no points remain.
     ''' </summary>
     Private Sub DelDatPt()
@@ -561,7 +561,7 @@ Err_Form_Unload:
         End If
 
         ' Plain deletion needs whole rows selected through the row headers.
-        If gDelPtOpt = 0 Then
+        If (gDelPtOpt And 3) = 0 Then
             If gss.SelectedRows.Count = 0 Then
                 MsgBox("No hay filas seleccionadas. Indique filas seleccionando" & Chr(13) & "el número correspondiente en la primera columna.",
                              MsgBoxStyle.Exclamation, "Editor de Puntos")
@@ -577,7 +577,7 @@ Err_Form_Unload:
         ProgressBar1.Minimum = 0
         ProgressBar1.Maximum = gss.SelectedRows.Count
 
-        If gDelPtOpt = 0 Then
+        If gDelPtOpt = 0 Or (gDelPtOpt And 4) Then
             For Each row In gss.SelectedRows 'Elimina puntos seleccionados
                 ProgressBar1.Value = i
                 ' Row.Index is 0-based, so adding 1 gives the row number passed together with
@@ -616,14 +616,16 @@ Err_Form_Unload:
         ProgressBar1.Maximum = gss.SelectedRows.Count
         i = 0
 
-        ' Grid rows are removed after the drawing objects in both modes, keeping gLthPt and
-        ' sswidth in step with the grid.
-        For Each row In gss.SelectedRows  'Elimina filas
-            ProgressBar1.Value = i
-            sswidth = sswidth - GetRowHeight(i)
-            gLthPt = gLthPt - 1
-            gss.Rows.Remove(row)
-        Next
+        ' Grid rows are removed after their drawing objects, keeping gLthPt and sswidth in step
+        ' with the grid.
+        If gDelPtOpt = 0 Or (gDelPtOpt And 4) Then
+            For Each row In gss.SelectedRows  'Elimina filas
+                ProgressBar1.Value = i
+                sswidth = sswidth - GetRowHeight(i)
+                gLthPt = gLthPt - 1
+                gss.Rows.Remove(row)
+            Next
+        End If
 
         ProgressBar1.Value = 0
 

@@ -43,7 +43,7 @@ Partial Public Class FrmLinPt
     End Sub
     ' Actualizamos si se considera elevación
     Private Sub ChkElev_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkElev.CheckStateChanged
-        ' Stored for the key, but CopyDatPt decides Z from the checkbox itself at drawing time.
+        ' Stored for the key; CopyDatPt reads it at drawing time.
         If ChkElev.CheckState = System.Windows.Forms.CheckState.Checked Then
             gBlkDat(gIndx).bElev = True
         Else
@@ -158,6 +158,7 @@ Partial Public Class FrmLinPt
             ' never reaches full.
             For l = 1 To UBound(gBlkDat)
                 gTabpt.ProgressBar1.Value = l
+                gBlkDat(l).bElev = BlkD.bElev
                 CopyDatPt(P2, 0, gBlkDat(l))
                 If (BlkD.objlin = 0) Then
                     DibLPt(P1, P2, BlkD, ssLin, m) 'Dibujamos segmentos de línea
@@ -322,9 +323,9 @@ Err_CmbOK_Click:
     Private Sub CopyDatPt(ByRef Pt() As Double, ByRef Indx As Integer, ByRef BlkD As BlkData)
         Pt(0) = BlkD.Datp(Indx).XYZ(0)
         Pt(1) = BlkD.Datp(Indx).XYZ(1)
-        ' Z comes from the point only when the checkbox is checked; otherwise the vertex is
+        ' Z comes from the point only when the key's elevation flag is set; otherwise the vertex is
         ' flattened to 0.
-        If ChkElev.CheckState = System.Windows.Forms.CheckState.Checked Then
+        If BlkD.bElev Then
             Pt(2) = BlkD.Datp(Indx).XYZ(2)
         Else
             Pt(2) = 0.0#

@@ -161,6 +161,22 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
+    Public Sub UpdatingAfterValidationWritesTheNumberWithoutItsPadding()
+        DismissingMessages(Sub()
+                               Dim pts = Load({"9", 10.0, 20.0, 1.0, "PI"}, {"101", 30.0, 40.0, 2.0, "BM"})
+                               doc.SendCommand("(ValDatPtEd) ")
+                               Grid.CurrentCell = Grid.Rows(0).Cells(4)
+                               Grid.BeginEdit(True)
+                               Grid.EditingControl.Text = "ARB"
+                               Grid.CurrentCell = Grid.Rows(1).Cells(0)
+                               Click("ActualPt")
+                               Dim types As Object = Nothing, values As Object = Nothing
+                               pts(0).GetXData("CVL_PUNTO", types, values)
+                               Assert.Equal({"9", "ARB", "9"}, {values(1), values(2), CType(doc.HandleToObject(values(3)), AcadText).TextString})
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ALayerThatTheDrawingLacksIsRefusedAndAnExistingOneIsWrittenToThePoint()
         doc.Layers.Add("OTRA")
         DismissingMessages(Sub()
@@ -236,6 +252,25 @@ Public Class HostSessionTests
                                options.repcoord.CheckState = CheckState.Unchecked
                                options.accept.PerformClick()
                            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingRepeatsDeletesTheSelectedRowsInGridAndDrawingOnlyWhenTicked()
+        For Each inSelected In {False, True}
+            DismissingMessages(Sub()
+                                   Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 10.0, 20.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
+                                   doc.SendCommand("(ValDatPtEd) ")
+                                   SelectRows(2)
+                                   Click("DelPt")
+                                   Assert.Equal({False, True, inSelected}, pts.Select(Function(p) p.Deleted))
+                                   Assert.Equal(If(inSelected, {"1"}, {"1", "3"}), Grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                               End Sub,
+                               Sub(f)
+                                   Dim options = CType(f, DelptOpt)
+                                   options.CheckBox1.CheckState = If(inSelected, CheckState.Checked, CheckState.Unchecked)
+                                   options.accept.PerformClick()
+                               End Sub)
+        Next
     End Sub
 
     <Fact>
@@ -344,7 +379,7 @@ Public Class HostSessionTests
                            Sub(f)
                                Dim lines = CType(f, FrmLinPt)
                                CType(lines.Controls.Find("OptDib3DPol", True)(0), RadioButton).PerformClick()
-                               lines.ChkElev.Checked = True
+                               lines.ChkElev.CheckState = CheckState.Checked
                                lines.ChkClosePol.CheckState = CheckState.Checked
                                lines.CmbOK.PerformClick()
                            End Sub)
@@ -365,6 +400,26 @@ Public Class HostSessionTests
                                offered = lines.LstCve1.Items.Cast(Of String)().ToArray()
                                lines.CmbL1L2All.PerformClick()
                                CType(lines.Controls.Find("OptDibPol", True)(0), RadioButton).PerformClick()
+                               lines.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub JoiningByDescriptionKeepsEachDescriptionsOwnElevationChoice()
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "ARB"}, {"2", 30.0, 40.0, 2.0, "ARB"}, {"3", 50.0, 60.0, 3.0, "POSTE"}, {"4", 70.0, 80.0, 4.0, "POSTE"})
+                               Click("UnePtDesc")
+                               Dim polyline = Assert.Single(doc.ModelSpace.OfType(Of Acad3DPolyline)())
+                               Assert.Equal({1.0, 2.0}, {polyline.Coordinates(2), polyline.Coordinates(5)}.OrderBy(Function(z) z))
+                               Assert.Equal({0.0, 0.0}, doc.ModelSpace.OfType(Of AcadLine)().SelectMany(Function(l) {l.StartPoint(2), l.EndPoint(2)}))
+                           End Sub,
+                           Sub(f)
+                               Dim lines = CType(f, FrmLinPt)
+                               lines.CmbL1L2All.PerformClick()
+                               lines.LstCve2.SelectedItem = "ARB"
+                               CType(lines.Controls.Find("OptDib3DPol", True)(0), RadioButton).PerformClick()
+                               lines.ChkElev.CheckState = CheckState.Checked
+                               lines.LstCve2.SelectedItem = "POSTE"
                                lines.CmbOK.PerformClick()
                            End Sub)
     End Sub
@@ -530,8 +585,8 @@ Public Class HostSessionTests
                                Dim line = Assert.Single(doc.ModelSpace.OfType(Of AcadLine)())
                                Assert.Equal({"NUEVAFrmLinPt", "DASHEDFrmLinPt"}, {line.Layer, line.Linetype})
                                Assert.All(doc.ModelSpace.OfType(Of AcadBlockReference)(), Sub(b) Assert.Equal({"NUEVAFrmBlkPt", "DASHEDFrmBlkPt"}, {b.Layer, b.Linetype}))
-                               Assert.Equal(2, doc.CommandLog.Where(Function(c) c.Contains("(command ""_layer"")")).Count())
-                               Assert.Equal(2, doc.CommandLog.Where(Function(c) c.Contains("(command ""_linetype"")")).Count())
+                               Assert.Equal(2, doc.CommandLog.Where(Function(c) c = "(command ""_layer"")").Count())
+                               Assert.Equal(2, doc.CommandLog.Where(Function(c) c = "(command ""_linetype"")").Count())
                            End Sub,
                            Sub(f)
                                ' What the user makes in the host's managers, which the stand-in does not draw.

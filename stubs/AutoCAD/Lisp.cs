@@ -184,7 +184,7 @@ namespace Autodesk.AutoCAD.Interop
                     for (int i = 1; i + 1 < list.Count; i += 2) symbols[((LispSymbol)list[i]).Name] = v = Eval(list[i + 1]);
                     return v;
                 case "if": return Eval(list[1]) != null ? Eval(list[2]) : list.Count > 3 ? Eval(list[3]) : null;
-                case "progn": return list.Skip(1).Select(Eval).LastOrDefault();
+                case "progn": return list.Skip(1).Select(Eval).ToList().LastOrDefault();
                 case "lambda": return list;
                 case "defun":
                     var lambda = new List<object> { new LispSymbol("lambda") };
@@ -209,7 +209,7 @@ namespace Autodesk.AutoCAD.Interop
             var parameters = AsList(lambda[1]).Cast<LispSymbol>().ToList();
             var saved = parameters.Select(p => GetSymbol(p.Name)).ToList();
             for (int i = 0; i < parameters.Count; i++) symbols[parameters[i].Name] = i < args.Count ? args[i] : null;
-            try { return lambda.Skip(2).Select(Eval).LastOrDefault(); }
+            try { return lambda.Skip(2).Select(Eval).ToList().LastOrDefault(); }
             finally { for (int i = 0; i < parameters.Count; i++) symbols[parameters[i].Name] = saved[i]; }
         }
 
