@@ -394,7 +394,7 @@ Err_Form_Unload:
 
                 ' XData slot 1 holds the point number, without PadTextNum's padding, and slot 3
                 ' the handle of the text showing it; a handle of "0" means the point has no such text.
-                objT(1) = LTrim(GetValueCell(i, 1))
+                objT(1) = Trim(GetValueCell(i, 1))
                 If objT(3) <> "0" Then
                     Ttx = cadApp.ActiveDocument.HandleToObject(objT(3))
                     Ttx.TextString = objT(1)
