@@ -1,10 +1,10 @@
 /*
  * The COM class behind IManagedInterface that the CAD host's LISP creates by ProgId
- * "GEDLL.Interface". It keeps the UTM grid the host defines (zone, hemisphere, units), converts
- * between UTM, TME and WGS84 (transverse Mercator of the GEToolkit stand-in, WGS84), composes
- * KML documents (styles, lines, polygons, points, image overlays) and writes them, runs the option
- * dialogs and hands back their LispString, captures the screen, and drives the globe viewer.
- * The globe viewer is reached through EARTHLib's ApplicationGE (a stand-in here).
+ * "GEDLL.Interface". It keeps the UTM grid the host defines (zone, hemisphere, units, datum),
+ * converts between UTM, TME and WGS84 (GpsToolkit's UTM grid, GEToolkit's transverse Mercator),
+ * composes KML documents (styles, lines, polygons, points, image overlays) and writes them, runs
+ * the option dialogs and hands back their LispString, captures the screen, and drives the globe
+ * viewer. The globe viewer is reached through EARTHLib's ApplicationGE (a stand-in here).
  */
 using System;
 using System.Collections.Generic;
@@ -17,6 +17,9 @@ using System.Windows.Forms;
 using System.Xml;
 using EARTHLib;
 using GEToolkit;
+using GMap.NET;
+using GMap.NET.MapProviders;
+using GpsToolkit;
 
 namespace GEDLL
 {
@@ -32,16 +35,15 @@ namespace GEDLL
         public static CultureInfo _cInfoEnUS = new CultureInfo("en-US");
 
         private const string KmlNs = "http://www.opengis.net/kml/2.2";
-        private const double K0 = 0.9996;
 
-        private int m_zone = 14;
-        private bool m_south;
+        private UTM m_grid = new UTM(14, false, "m", Datum.WGS84);
         private string m_units = "m";
         private bool m_utmDefined;
         private XmlDocument m_kml;
         private XmlElement m_kmlDoc;
         private ApplicationGE m_ge;
         private Form m_waitForm;
+        private double[] m_area = new double[4];
 
         public Interface()
         {
@@ -94,7 +96,7 @@ namespace GEDLL
         {
             double[] ll = UTMtoLatLon(xUTM, yUTM);
             double f = CE_GetGridToMFact();
-            return SetView(ll[0], ll[1], wView * f / 111320.0, hView * f / 110540.0, waitSeconds, displayMessage, intHwnd);
+            return SetView(ll[0], ll[1], wView * f / (111320.0 * Math.Cos(ll[0] * Math.PI / 180)), hView * f / 110540.0, waitSeconds, displayMessage, intHwnd);
         }
 
         /// <summary>
@@ -154,17 +156,24 @@ namespace GEDLL
 
         #region coordinates
 
+        /// <summary>
+        /// datum is the grid's EPSG code: the UTM grids of NAD27 (267zz), NAD83 (269zz), PSAD56
+        /// (248zz) and SAD69 (291zz) take their datum; any other code (0, 326zz, 327zz) WGS84.
+        /// </summary>
         public void DefineUTM(int zoneUTM, int south, string units, int datum)
         {
-            m_zone = zoneUTM;
-            m_south = south != 0;
-            Units = units;
-            m_utmDefined = true;
+            int i = Array.IndexOf(new[] { 267, 269, 248, 291 }, datum / 100);
+            DefineUTMStr(zoneUTM, south, units, i < 0 ? "WGS84" : new[] { "NAD27", "NAD83", "PSAD56", "SAD69" }[i]);
         }
 
+        /// <summary>
+        /// datum is named as GpsToolkit names it; WGS84 when empty or unknown.
+        /// </summary>
         public void DefineUTMStr(int zoneUTM, int south, string units, string datum)
         {
-            DefineUTM(zoneUTM, south, units, 0);
+            m_grid = new UTM(zoneUTM, south != 0, "m", Datum.FromName(datum) ?? Datum.WGS84);
+            Units = units;
+            m_utmDefined = true;
         }
 
         /// <summary>
@@ -203,8 +212,7 @@ namespace GEDLL
         {
             double f = CE_GetGridToMFact();
             double[] ll = TMInverse(xTME * f, yTME * f, longMC, 1.0, 500000, 0);
-            double[] xy = TMForward(ll[0], ll[1], CentralMeridian(m_zone), K0, 500000, m_south ? 10000000 : 0);
-            return new[] { xy[0] / f, xy[1] / f };
+            return WGS84toGrid(ll[0], ll[1], 0);
         }
 
         public double[] UTMtoTME(double xUTM, double yUTM, double longMC)
@@ -221,6 +229,7 @@ namespace GEDLL
         /// </summary>
         public double[] CE_PMinMaxUTMCoords(double xMinUTM, double yMinUTM, double xMaxUTM, double yMaxUTM)
         {
+            m_area = new[] { xMinUTM, yMinUTM, xMaxUTM, yMaxUTM };
             double[] r = { double.MaxValue, double.MaxValue, double.MinValue, double.MinValue };
             foreach (double[] c in new[] { new[] { xMinUTM, yMinUTM }, new[] { xMaxUTM, yMinUTM }, new[] { xMaxUTM, yMaxUTM }, new[] { xMinUTM, yMaxUTM } })
             {
@@ -243,31 +252,25 @@ namespace GEDLL
 
         /// <summary>
         /// Latitude and longitude to grid x, y in the defined units, for the WGS84 UTM zone of
-        /// EPSG (326zz north, 327zz south) or, for any other code, the defined zone.
+        /// EPSG (326zz north, 327zz south) or, for any other code, the defined grid.
         /// </summary>
         internal double[] WGS84toGrid(double latitude, double longitude, int EPSG)
         {
-            int zone = m_zone;
-            bool south = m_south;
+            UTM grid = m_grid;
             if ((EPSG >= 32601 && EPSG <= 32660) || (EPSG >= 32701 && EPSG <= 32760))
-            {
-                zone = EPSG % 100;
-                south = EPSG > 32700;
-            }
+                grid = new UTM(EPSG % 100, EPSG > 32700, "m", Datum.WGS84);
             double f = CE_GetGridToMFact();
-            double[] xy = TMForward(latitude, longitude, CentralMeridian(zone), K0, 500000, south ? 10000000 : 0);
+            double[] xy = new double[2];
+            grid.FromWGS84(latitude, longitude, out xy[0], out xy[1]);
             return new[] { xy[0] / f, xy[1] / f };
         }
 
         private double[] UTMtoLatLon(double xUTM, double yUTM)
         {
             double f = CE_GetGridToMFact();
-            return TMInverse(xUTM * f, yUTM * f, CentralMeridian(m_zone), K0, 500000, m_south ? 10000000 : 0);
-        }
-
-        private static double CentralMeridian(int zone)
-        {
-            return zone * 6 - 183;
+            double[] ll = new double[2];
+            m_grid.ToWGS84(xUTM * f, yUTM * f, out ll[0], out ll[1]);
+            return ll;
         }
 
         private static double[] TMForward(double latDeg, double lonDeg, double lon0Deg, double k0, double fe, double fn)
@@ -409,11 +412,12 @@ namespace GEDLL
         public void SetKmlView(double xUTM, double yUTM, double wView, double hView)
         {
             double[] ll = UTMtoLatLon(xUTM, yUTM);
-            XmlElement look = Add(KmlDocument(), "LookAt");
+            XmlElement look = KmlDocument()["LookAt", KmlNs] ?? Add(m_kmlDoc, "LookAt");
+            look.RemoveAll();
             Add(look, "longitude", Num(ll[1]));
             Add(look, "latitude", Num(ll[0]));
             Add(look, "range", Num(Math.Max(wView, hView) * CE_GetGridToMFact()));
-            m_kmlDoc.InsertAfter(look, m_kmlDoc.FirstChild);
+            m_kmlDoc.InsertAfter(look, m_kmlDoc["description", KmlNs] ?? m_kmlDoc.FirstChild);
         }
 
         public void WriteKmlFile(string fileName)
@@ -674,20 +678,26 @@ namespace GEDLL
         }
 
         /// <summary>
-        /// Writes an image of the map area of a UTM rectangle (the bounds of the last defined area
-        /// when all are 0) widened by marginPercent, and returns its corners {lat north, lat south,
-        /// long east, long west}.
+        /// Writes the map provider's image, at zoomLevel, of a UTM rectangle (the last one given to
+        /// CE_PMinMaxUTMCoords when all are 0) widened by marginPercent, and returns its corners
+        /// {lat north, lat south, long east, long west}.
         /// </summary>
         public double[] CE_GetPolygonImage(int zoomLevel, string fileName, int convertToGrayScale, string imageFormat, double marginPercent,
                                            int getImgFromGE = 0, double xminUTM = 0, double yminUTM = 0, double xmaxUTM = 0, double ymaxUTM = 0)
         {
-            double mx = (xmaxUTM - xminUTM) * marginPercent / 100, my = (ymaxUTM - yminUTM) * marginPercent / 100;
-            double[] box = CE_PMinMaxUTMCoords(xminUTM - mx, yminUTM - my, xmaxUTM + mx, ymaxUTM + my);
-            int size = 256 << Math.Max(0, Math.Min(4, zoomLevel - 15));
-            using (Bitmap bmp = new Bitmap(size, size))
+            double[] keep = m_area, a = xminUTM == 0 && yminUTM == 0 && xmaxUTM == 0 && ymaxUTM == 0 ? keep : new[] { xminUTM, yminUTM, xmaxUTM, ymaxUTM };
+            double mx = (a[2] - a[0]) * marginPercent / 100, my = (a[3] - a[1]) * marginPercent / 100;
+            double[] box = CE_PMinMaxUTMCoords(a[0] - mx, a[1] - my, a[2] + mx, a[3] + my);
+            m_area = keep;
+            using (Bitmap bmp = GMapProviders.GoogleSatelliteMap.GetImage(new RectLatLng(box[3], box[0], box[2] - box[0], box[3] - box[1]), zoomLevel))
             {
-                using (Graphics g = Graphics.FromImage(bmp))
-                    g.Clear(convertToGrayScale != 0 ? Color.Gray : Color.LightGreen);
+                for (int y = 0; convertToGrayScale != 0 && y < bmp.Height; y++)
+                    for (int x = 0; x < bmp.Width; x++)
+                    {
+                        Color c = bmp.GetPixel(x, y);
+                        int gray = (int)(0.299 * c.R + 0.587 * c.G + 0.114 * c.B);
+                        bmp.SetPixel(x, y, Color.FromArgb(gray, gray, gray));
+                    }
                 bmp.Save(fileName, ImageFormatOf(imageFormat));
             }
             return new[] { box[3], box[1], box[2], box[0] };

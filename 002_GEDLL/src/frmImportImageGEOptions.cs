@@ -91,6 +91,15 @@ namespace GEDLL
 			// Initialize help provider
 			Functions.InitHelp();
 
+			// Filled before RestoreSettings, which selects the saved resolution. Accept writes the
+			// selected index, 0 to 3, rather than the text.
+			this.cboImageRes.Items.Add("Normal");
+			this.cboImageRes.Items.Add("Mediana");
+			this.cboImageRes.Items.Add("Alta");
+			this.cboImageRes.Items.Add("La mas alta");
+
+			cboImageRes.SelectedIndex = 0;
+
 			// Must run before SetGridInfo, which reads the m_EPSG, m_gridName and m_countryName
 			// values restored here.
 			RestoreSettings();
@@ -425,20 +434,11 @@ namespace GEDLL
 		}
 
 		/// <summary>
-		/// Runs after the constructor, when the form is first shown. The resolution list is filled
-		/// only here, and index 0 is then selected. Accept writes the selected index, 0 to 3,
-		/// rather than the text.
+		/// Runs after the constructor, when the form is first shown.
 		/// </summary>
 		private void frmImportImageGEOptions_Load(object sender, System.EventArgs e)
 		{
 			this.lblGrid.Text = m_countryName + ", " + m_gridName; 
-
-			this.cboImageRes.Items.Add("Normal");
-			this.cboImageRes.Items.Add("Mediana");
-			this.cboImageRes.Items.Add("Alta");
-			this.cboImageRes.Items.Add("La mas alta");
-
-			cboImageRes.SelectedIndex = 0;
 		}
 
 		/// <summary>

@@ -57,6 +57,16 @@ namespace GEDLL.Tests
         }
 
         [Fact]
+        public void Viewer_SetViewUTMShowsTheWidthAsked()
+        {
+            Interface ge = new Interface();
+            ge.DefineUTM(13, 0, "m", 0);
+            ge.InitGE(0);
+            ge.SetViewUTM(500000, 4394000, 4000, 1000, 0, 0, 0);
+            Assert.Equal(2000 / Math.Tan(Math.PI / 6), new EARTHLib.ApplicationGE().GetCamera(0).Range, 3);
+        }
+
+        [Fact]
         public void Coordinates_UTMOnCentralMeridianGivesKnownLatitude()
         {
             // On the central meridian northing is 0.9996 times the meridian arc: 45 N is
@@ -90,6 +100,20 @@ namespace GEDLL.Tests
             Interface feet = NewUTM14("us-ft");
             Assert.Equal(1200.0 / 3937.0, feet.CE_GetGridToMFact(), 12);
             Assert.Equal(ge.UTMtoWGS84(486000, 2148000), feet.UTMtoWGS84(486000 * 3937.0 / 1200.0, 2148000 * 3937.0 / 1200.0));
+        }
+
+        [Fact]
+        public void Coordinates_GridDatumIsUsed()
+        {
+            // NAD27 grid: Clarke 1866 coordinates, then NAD27's shift (-8, 160, 176) m to WGS84.
+            Interface ge = new Interface();
+            ge.DefineUTMStr(13, 0, "m", "NAD27");
+            string nad27 = ge.UTMtoWGS84(500000, 4394000);
+            string[] ll = nad27.Trim('(', ')').Split(' ');
+            Assert.Equal(39.697725, double.Parse(ll[0], CultureInfo.InvariantCulture), 6);
+            Assert.Equal(-105.000573, double.Parse(ll[1], CultureInfo.InvariantCulture), 6);
+            ge.DefineUTM(13, 0, "m", 26713);
+            Assert.Equal(nad27, ge.UTMtoWGS84(500000, 4394000));
         }
 
         [Fact]
@@ -138,6 +162,20 @@ namespace GEDLL.Tests
         }
 
         [Fact]
+        public void Kml_ViewReplacedAfterTheDescription()
+        {
+            Interface ge = NewUTM14();
+            ge.InitKmlDoc("Vista", "Predio");
+            ge.SetKmlView(486000, 2148000, 500, 500);
+            ge.SetKmlView(486000, 2148000, 800, 500);
+            string file = TempFile(".kml");
+            ge.WriteKmlFile(file);
+            XmlDocument doc = new XmlDocument();
+            doc.Load(file);
+            Assert.Equal("description", doc.GetElementsByTagName("LookAt").Cast<XmlNode>().Single().PreviousSibling.LocalName);
+        }
+
+        [Fact]
         public void Kml_CoordinatesOfWrongShapeAreRefused()
         {
             Interface ge = NewUTM14();
@@ -156,12 +194,39 @@ namespace GEDLL.Tests
         }
 
         [Fact]
+        public void Dialogs_ImportImageSettingsComeBack()
+        {
+            Interface ge = NewUTM14();
+            AnswerDialog<frmImportImageGEOptions>(f =>
+            {
+                ((ComboBox)f.Controls.Find("cboImageRes", true)[0]).SelectedIndex = 2;
+                ((NumericUpDown)f.Controls.Find("numMargin", true)[0]).Value = 15;
+                f.AcceptButton.PerformClick();
+            });
+            ge.ImportImageFromGEOptions(0);
+            AnswerDialog<frmImportImageGEOptions>(f => f.AcceptButton.PerformClick());
+            Assert.EndsWith(" 2 15)", ge.ImportImageFromGEOptions(0));
+        }
+
+        [Fact]
         public void Images_PolygonImageWrittenWithItsBounds()
         {
             string file = TempFile(".png");
-            double[] box = NewUTM14().CE_GetPolygonImage(17, file, 0, "PNG", 10, 0, 480000, 2140000, 490000, 2150000);
+            double[] box = NewUTM14().CE_GetPolygonImage(12, file, 0, "PNG", 10, 0, 480000, 2140000, 490000, 2150000);
             Assert.True(File.Exists(file));
             Assert.True(box[0] > box[1] && box[2] > box[3]);
+        }
+
+        [Fact]
+        public void Images_PolygonImageOfTheLastAreaFromTheMap()
+        {
+            Interface ge = NewUTM14();
+            double[] area = ge.CE_PMinMaxUTMCoords(480000, 2140000, 490000, 2150000);
+            string file = TempFile(".png");
+            double[] box = ge.CE_GetPolygonImage(12, file, 1, "PNG", 0);
+            Assert.Equal(new[] { area[3], area[1], area[2], area[0] }, box);
+            using (System.Drawing.Bitmap bmp = new System.Drawing.Bitmap(file))
+                Assert.Equal(Math.Round((box[2] - box[3]) / 360 * (256 << 12)), bmp.Width);
         }
 
         [Fact]

@@ -11,20 +11,18 @@ namespace GEToolkit
     /// <summary>Reference ellipsoid: semi-major axis A (m) and flattening F.</summary>
     public class Ellipsoid
     {
-        public static readonly Ellipsoid WGS84 = new Ellipsoid("WGS84", 6378137.0, 1 / 298.257223563);
-        public static readonly Ellipsoid GRS80 = new Ellipsoid("GRS80", 6378137.0, 1 / 298.257222101);
-        public static readonly Ellipsoid GRS67 = new Ellipsoid("GRS67", 6378160.0, 1 / 298.25);
-        public static readonly Ellipsoid International1924 = new Ellipsoid("International 1924", 6378388.0, 1 / 297.0);
-        public static readonly Ellipsoid Clarke1866 = new Ellipsoid("Clarke 1866", 6378206.4, 1 / 294.978698214);
+        public static readonly Ellipsoid WGS84 = new Ellipsoid(6378137.0, 1 / 298.257223563);
+        public static readonly Ellipsoid GRS80 = new Ellipsoid(6378137.0, 1 / 298.257222101);
+        public static readonly Ellipsoid GRS67 = new Ellipsoid(6378160.0, 1 / 298.25);
+        public static readonly Ellipsoid International1924 = new Ellipsoid(6378388.0, 1 / 297.0);
+        public static readonly Ellipsoid Clarke1866 = new Ellipsoid(6378206.4, 1 / 294.978698214);
 
-        public Ellipsoid(string name, double a, double f)
+        public Ellipsoid(double a, double f)
         {
-            Name = name;
             A = a;
             F = f;
         }
 
-        public string Name { get; private set; }
         public double A { get; private set; }
         public double F { get; private set; }
 
@@ -44,7 +42,6 @@ namespace GEToolkit
         public TransverseMercator(Ellipsoid ellipsoid, double centralMeridian, double scaleFactor,
                                   double falseEasting, double falseNorthing)
         {
-            Ellipsoid = ellipsoid;
             CentralMeridian = centralMeridian;
             ScaleFactor = scaleFactor;
             FalseEasting = falseEasting;
@@ -70,7 +67,6 @@ namespace GEToolkit
                 4279 * n4 / 630 };
         }
 
-        public Ellipsoid Ellipsoid { get; private set; }
         public double CentralMeridian { get; private set; }
         public double ScaleFactor { get; private set; }
         public double FalseEasting { get; private set; }

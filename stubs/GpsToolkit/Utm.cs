@@ -87,17 +87,11 @@ namespace GpsToolkit
         {
             if (zone < 1 || zone > 60)
                 throw new ArgumentOutOfRangeException("zone");
-            Zone = zone;
-            South = south;
-            Units = units;
             Datum = datum;
             MetersPerUnit = UnitsToMeters(units);
             m_tm = new TransverseMercator(datum.Ellipsoid, zone * 6 - 183, 0.9996, 500000, south ? 10000000 : 0);
         }
 
-        public int Zone { get; private set; }
-        public bool South { get; private set; }
-        public string Units { get; private set; }
         public Datum Datum { get; private set; }
         public double MetersPerUnit { get; private set; }
 
@@ -117,13 +111,6 @@ namespace GpsToolkit
             m_tm.Forward(lat, lon, out x, out y);
             x /= MetersPerUnit;
             y /= MetersPerUnit;
-        }
-
-        /// <summary>The UTM zone (1..60) holding that longitude (deg).</summary>
-        public static int ZoneOf(double longitude)
-        {
-            int zone = (int)Math.Floor((longitude + 180) / 6) % 60 + 1;
-            return zone < 1 ? zone + 60 : zone;
         }
 
         /// <summary>Meters in one unit: "m", "ft" (0.3048) or "us-ft" (1200/3937).</summary>
