@@ -666,15 +666,21 @@ namespace GEDLL
                         bool isBack = c.R == back.R && c.G == back.G && c.B == back.B;
                         if (isBack)
                             c = newBack;
-                        int gray = (int)(0.299 * c.R + 0.587 * c.G + 0.114 * c.B);
-                        if (colorConv == 1)
-                            c = gray < 128 ? Color.Black : Color.White;
-                        else if (colorConv == 2)
-                            c = Color.FromArgb(gray, gray, gray);
-                        bmp.SetPixel(x, y, isBack && makeBackGTransparent != 0 ? Color.Transparent : c);
+                        bmp.SetPixel(x, y, isBack && makeBackGTransparent != 0 ? Color.Transparent : ConvertColor(c, colorConv));
                     }
                 bmp.Save(fileName, ImageFormatOf(imageFormat));
             }
+        }
+
+        /// <summary>
+        /// colorConv 1 gives black and white, 2 grayscale; any other value keeps the color.
+        /// </summary>
+        private static Color ConvertColor(Color c, int colorConv)
+        {
+            int gray = (int)(0.299 * c.R + 0.587 * c.G + 0.114 * c.B);
+            if (colorConv == 1)
+                return gray < 128 ? Color.Black : Color.White;
+            return colorConv == 2 ? Color.FromArgb(gray, gray, gray) : c;
         }
 
         /// <summary>
@@ -691,13 +697,10 @@ namespace GEDLL
             m_area = keep;
             using (Bitmap bmp = GMapProviders.GoogleSatelliteMap.GetImage(new RectLatLng(box[3], box[0], box[2] - box[0], box[3] - box[1]), zoomLevel))
             {
-                for (int y = 0; convertToGrayScale != 0 && y < bmp.Height; y++)
-                    for (int x = 0; x < bmp.Width; x++)
-                    {
-                        Color c = bmp.GetPixel(x, y);
-                        int gray = (int)(0.299 * c.R + 0.587 * c.G + 0.114 * c.B);
-                        bmp.SetPixel(x, y, Color.FromArgb(gray, gray, gray));
-                    }
+                if (convertToGrayScale != 0)
+                    for (int y = 0; y < bmp.Height; y++)
+                        for (int x = 0; x < bmp.Width; x++)
+                            bmp.SetPixel(x, y, ConvertColor(bmp.GetPixel(x, y), 2));
                 bmp.Save(fileName, ImageFormatOf(imageFormat));
             }
             return new[] { box[3], box[1], box[2], box[0] };
