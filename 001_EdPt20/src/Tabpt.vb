@@ -393,7 +393,8 @@ Err_Form_Unload:
                 dz = (XYZPt(2) - Pt(2))
 
                 ' XData slot 1 holds the point number, without PadTextNum's padding, and slot 3
-                ' the handle of the text showing it; a handle of "0" means the point has no such text.
+                ' the handle of the text showing it; a handle of "0" means the point has no such
+                ' text.
                 objT(1) = Trim(GetValueCell(i, 1))
                 If objT(3) <> "0" Then
                     Ttx = cadApp.ActiveDocument.HandleToObject(objT(3))
@@ -532,8 +533,8 @@ Err_Form_Unload:
     ''' Deletes points from the drawing and from the grid. With no duplicates flagged, or with
     ''' gDelPtOpt 0 or its bit 4 set after gfrmDelptOpt closes, it deletes the selected rows' points
     ''' together with their texts. It runs DelPtCoordRep for gDelPtOpt's bit 1 and DelPtNumRep for
-    ''' its bit 2. Afterwards duplicates are re-marked and rows
-    ''' renumbered, and the form closes once no points remain.
+    ''' its bit 2. Afterwards duplicates are re-marked and rows renumbered, and the form closes
+    ''' once no points remain.
     ''' </summary>
     Private Sub DelDatPt()
         On Error Resume Next
@@ -546,6 +547,7 @@ Err_Form_Unload:
         Dim objP, objT As Object
         Dim row As DataGridViewRow
         Dim cell As DataGridViewCell
+        Dim bDelRows As Boolean
 
         ' Reset so that the plain selected-rows path is used when the options dialog is not shown.
         gDelPtOpt = 0
@@ -560,7 +562,9 @@ Err_Form_Unload:
 
         End If
 
-        ' Plain deletion needs whole rows selected through the row headers.
+        ' The selected rows go unless only repeats were chosen. Plain deletion needs whole rows
+        ' selected through the row headers.
+        bDelRows = gDelPtOpt = 0 Or (gDelPtOpt And 4) <> 0
         If (gDelPtOpt And 3) = 0 Then
             If gss.SelectedRows.Count = 0 Then
                 MsgBox("No hay filas seleccionadas. Indique filas seleccionando" & Chr(13) & "el número correspondiente en la primera columna.",
@@ -577,7 +581,7 @@ Err_Form_Unload:
         ProgressBar1.Minimum = 0
         ProgressBar1.Maximum = gss.SelectedRows.Count
 
-        If gDelPtOpt = 0 Or (gDelPtOpt And 4) Then
+        If bDelRows Then
             For Each row In gss.SelectedRows 'Elimina puntos seleccionados
                 ProgressBar1.Value = i
                 ' Row.Index is 0-based, so adding 1 gives the row number passed together with
@@ -618,7 +622,7 @@ Err_Form_Unload:
 
         ' Grid rows are removed after their drawing objects, keeping gLthPt and sswidth in step
         ' with the grid.
-        If gDelPtOpt = 0 Or (gDelPtOpt And 4) Then
+        If bDelRows Then
             For Each row In gss.SelectedRows  'Elimina filas
                 ProgressBar1.Value = i
                 sswidth = sswidth - GetRowHeight(i)
