@@ -102,6 +102,7 @@ Friend Class ClsBlkView
 
         Dim tGUID As GUID
         Dim tPicConv As PicBmp
+        tGUID.Initialize()
         With tGUID
 
             .Data1 = &H20400
@@ -127,7 +128,7 @@ Friend Class ClsBlkView
     ''' </summary>
     Public WriteOnly Property StringBuffer() As String
         Set(ByVal Value As String)
-            Dim j As Short, v As Short
+            Dim j As Integer, v As Integer
             v = 0
             ReDim mvarBuffer(Len(Value) / 2 - 1)
             For j = 1 To Len(Value) Step 2
@@ -153,7 +154,10 @@ Friend Class ClsBlkView
             Next
             WriteImage()
 
-            mvarPicture = System.Drawing.Image.FromFile(mvarFileName)
+            ' A copy is kept, so the file is released before it is removed.
+            Using img As System.Drawing.Image = System.Drawing.Image.FromFile(mvarFileName)
+                mvarPicture = New System.Drawing.Bitmap(img)
+            End Using
             ' Removes the temp file once the image has been read from it.
             Kill(mvarFileName)
         End Set
@@ -414,10 +418,10 @@ NoPreview:
                 GetDrawingPreview = False
                 Exit Function
             End If
-            ' Reads headerOffset + 40 more bytes, so the preview header fields sit at the end of
-            ' this buffer.
+            ' Reads headerOffset + 40 bytes from the start of the file, so the preview header fields
+            ' sit at the end of this buffer.
             ReDim tmpBuffer(headerOffset + 39)
-            FileGet(fileNum, tmpBuffer) 'read header data
+            FileGet(fileNum, tmpBuffer, 1) 'read header data
         End If
 
         ' The type byte is at index UBound - 9, followed by a 4-byte data offset and a 4-byte data
@@ -462,7 +466,10 @@ NoPreview:
                 ' reads either format.
                 WriteImage()
 
-                mvarPicture = System.Drawing.Image.FromFile(mvarFileName)
+                ' A copy is kept, so the temp file is not held open for the next call.
+                Using img As System.Drawing.Image = System.Drawing.Image.FromFile(mvarFileName)
+                    mvarPicture = New System.Drawing.Bitmap(img)
+                End Using
                 GetDrawingPreview = True
                 Exit Function
 

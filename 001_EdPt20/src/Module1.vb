@@ -95,11 +95,11 @@ Module Module1
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
             Dim RowX As DataGridViewRow = DirectCast(x, DataGridViewRow)
             Dim RowY As DataGridViewRow = DirectCast(y, DataGridViewRow)
-            Dim result As Integer = String.Compare((RowX.Cells(1).Value).ToString, (RowY.Cells(1).Value).ToString)
+            Dim result As Integer = String.Compare(Convert.ToString(RowX.Cells(1).Value), Convert.ToString(RowY.Cells(1).Value))
             If result = 0 Then
-                result = String.Compare((RowX.Cells(2).Value).ToString, (RowY.Cells(2).Value).ToString)
+                result = String.Compare(Convert.ToString(RowX.Cells(2).Value), Convert.ToString(RowY.Cells(2).Value))
                 If result = 0 Then
-                    result = String.Compare((RowX.Cells(3).Value).ToString, (RowY.Cells(3).Value).ToString)
+                    result = String.Compare(Convert.ToString(RowX.Cells(3).Value), Convert.ToString(RowY.Cells(3).Value))
                 End If
             End If
             Return (result * sortOrderModifier)
@@ -124,9 +124,9 @@ Module Module1
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
             Dim RowX As DataGridViewRow = DirectCast(x, DataGridViewRow)
             Dim RowY As DataGridViewRow = DirectCast(y, DataGridViewRow)
-            Dim result As Integer = String.Compare((RowX.Cells(1).Value).ToString, (RowY.Cells(1).Value).ToString)
+            Dim result As Integer = String.Compare(Convert.ToString(RowX.Cells(1).Value), Convert.ToString(RowY.Cells(1).Value))
             If result = 0 Then
-                result = String.Compare((RowX.Cells(2).Value).ToString, (RowY.Cells(2).Value).ToString)
+                result = String.Compare(Convert.ToString(RowX.Cells(2).Value), Convert.ToString(RowY.Cells(2).Value))
             End If
             Return (result * sortOrderModifier)
         End Function
@@ -695,7 +695,7 @@ Module Module1
         gRGB(152) = "0 0.325 0.65"
         gRGB(153) = "0.325 0.4875 0.65"
         gRGB(154) = "0 0.25 0.5"
-        gRGB(155) = " 0.25 0.375 0.5"
+        gRGB(155) = "0.25 0.375 0.5"
         gRGB(156) = "0 0.15 0.3"
         gRGB(157) = "0.15 0.225 0.3"
         gRGB(158) = "0 0.075 0.15"
@@ -828,7 +828,7 @@ Module Module1
         rgbArr = Split(gRGB(wClr), " ")
         ' Each fraction is scaled by 255 and rounded by CInt. For example, "1 0.5 0.5" gives 255,
         ' 128 and 128, because 127.5 rounds to the even 128.
-        ACItoRGB = Color.FromArgb(255, CInt(Double.Parse(rgbArr(0)) * 255), CInt(Double.Parse(rgbArr(1)) * 255), CInt(Double.Parse(rgbArr(2)) * 255))
+        ACItoRGB = Color.FromArgb(255, CInt(Double.Parse(rgbArr(0), Globalization.CultureInfo.InvariantCulture) * 255), CInt(Double.Parse(rgbArr(1), Globalization.CultureInfo.InvariantCulture) * 255), CInt(Double.Parse(rgbArr(2), Globalization.CultureInfo.InvariantCulture) * 255))
     End Function
     ''' <summary>
     ''' Prints a few lines of dots at AutoCAD's command line to push earlier text out of view. The
@@ -882,8 +882,8 @@ Module Module1
         If Err.Number <> 0 Then
             Exit Function
         End If
-        ' From here on, errors are not trapped. A field that CInt, CDbl or CBool cannot convert
-        ' raises an exception to the caller while the file is still open.
+        ' From here on, errors are not trapped. A field that CInt, Double.Parse or CBool cannot
+        ' convert raises an exception to the caller while the file is still open.
         On Error GoTo 0
         FileOpen(fNum, openDlg.FileName, OpenMode.Input)
         linein = LineInput(fNum)
@@ -942,7 +942,7 @@ Module Module1
                                 ' to forward slashes for Lisp. The nil ends the command at the
                                 ' insertion prompt, so the block definition is added without
                                 ' placing an insert.
-                                Vl.EvalLispExpression("(command ""_INSERT"" """ & Replace(My.Application.Info.DirectoryPath & "\" & fas, "\", "/") & """ nil)")
+                                Vl.EvalLispExpression("(command ""_INSERT"" """ & Replace(fas, "\", "/") & """ nil)")
                             End If
                         End If
                     End If
@@ -957,15 +957,15 @@ Module Module1
                 BlkD.Color = CInt(Entsel(3))
                 BlkD.LineType = Entsel(4)
                 BlkD.Layer = Entsel(5)
-                BlkD.Rot = CDbl(Entsel(6))
-                BlkD.EscXYZ(0) = CDbl(Entsel(7))
-                BlkD.EscXYZ(1) = CDbl(Entsel(8))
-                BlkD.EscXYZ(2) = CDbl(Entsel(9))
-                BlkD.Width = CDbl(Entsel(10))
-                BlkD.Height = CDbl(Entsel(11))
-                BlkD.OffXYZ(0) = CDbl(Entsel(12))
-                BlkD.OffXYZ(1) = CDbl(Entsel(13))
-                BlkD.OffXYZ(2) = CDbl(Entsel(14))
+                BlkD.Rot = Double.Parse(Entsel(6), Globalization.CultureInfo.InvariantCulture)
+                BlkD.EscXYZ(0) = Double.Parse(Entsel(7), Globalization.CultureInfo.InvariantCulture)
+                BlkD.EscXYZ(1) = Double.Parse(Entsel(8), Globalization.CultureInfo.InvariantCulture)
+                BlkD.EscXYZ(2) = Double.Parse(Entsel(9), Globalization.CultureInfo.InvariantCulture)
+                BlkD.Width = Double.Parse(Entsel(10), Globalization.CultureInfo.InvariantCulture)
+                BlkD.Height = Double.Parse(Entsel(11), Globalization.CultureInfo.InvariantCulture)
+                BlkD.OffXYZ(0) = Double.Parse(Entsel(12), Globalization.CultureInfo.InvariantCulture)
+                BlkD.OffXYZ(1) = Double.Parse(Entsel(13), Globalization.CultureInfo.InvariantCulture)
+                BlkD.OffXYZ(2) = Double.Parse(Entsel(14), Globalization.CultureInfo.InvariantCulture)
                 BlkD.bEsc = CBool(Entsel(15))
                 BlkD.bElev = CBool(Entsel(16))
                 BlkD.bClosePol = CBool(Entsel(17))
@@ -1036,7 +1036,8 @@ lab_2:
     End Function
     ''' <summary>
     ''' Writes the "***DATPT" header and then one 19-field line for each item in LstCve, in the
-    ''' order OpenFileDatPt reads. It returns False when the save dialog is cancelled.
+    ''' order OpenFileDatPt reads, with decimal points whatever the culture. It returns False when
+    ''' the save dialog is cancelled.
     ''' </summary>
     Public Function SaveFileDatPt(ByRef LstCve As ListBox) As Boolean            ' Grabar archivo configuración de puntos
         Dim fNum As Short
@@ -1082,7 +1083,7 @@ lab_2:
             End If
             ' Booleans are written as CShort values, -1 for True and 0 for False, which CBool
             ' turns back into the same flags on loading.
-            wcfg = BlkD.Desc + "," + BlkD.fname + "," + BlkD.blkName + "," + CStr(BlkD.Color) + "," + BlkD.LineType + "," + BlkD.Layer + "," + CStr(BlkD.Rot) + "," + CStr(BlkD.EscXYZ(0)) + "," + CStr(BlkD.EscXYZ(1)) + "," + CStr(BlkD.EscXYZ(2)) + "," + CStr(BlkD.Width) + "," + CStr(BlkD.Height) + "," + CStr(BlkD.OffXYZ(0)) + "," + CStr(BlkD.OffXYZ(1)) + "," + CStr(BlkD.OffXYZ(2)) + "," + CStr(CShort(BlkD.bEsc)) + "," + CStr(CShort(BlkD.bElev)) + "," + CStr(CShort(BlkD.bClosePol)) + "," + CStr(BlkD.objlin)
+            wcfg = BlkD.Desc + "," + BlkD.fname + "," + BlkD.blkName + "," + CStr(BlkD.Color) + "," + BlkD.LineType + "," + BlkD.Layer + "," + BlkD.Rot.ToString(Globalization.CultureInfo.InvariantCulture) + "," + BlkD.EscXYZ(0).ToString(Globalization.CultureInfo.InvariantCulture) + "," + BlkD.EscXYZ(1).ToString(Globalization.CultureInfo.InvariantCulture) + "," + BlkD.EscXYZ(2).ToString(Globalization.CultureInfo.InvariantCulture) + "," + BlkD.Width.ToString(Globalization.CultureInfo.InvariantCulture) + "," + BlkD.Height.ToString(Globalization.CultureInfo.InvariantCulture) + "," + BlkD.OffXYZ(0).ToString(Globalization.CultureInfo.InvariantCulture) + "," + BlkD.OffXYZ(1).ToString(Globalization.CultureInfo.InvariantCulture) + "," + BlkD.OffXYZ(2).ToString(Globalization.CultureInfo.InvariantCulture) + "," + CStr(CShort(BlkD.bEsc)) + "," + CStr(CShort(BlkD.bElev)) + "," + CStr(CShort(BlkD.bClosePol)) + "," + CStr(BlkD.objlin)
             PrintLine(fNum, wcfg)
         Next
         FileClose(fNum)
@@ -1127,7 +1128,7 @@ lab_2:
         Next
     End Function
     Public Sub SetWindowOnTop(ByRef f As Form, ByRef bAlwaysOnTop As Boolean)                    ' Prender formas en otras aplicaciones
-        f.TopMost = True
+        f.TopMost = bAlwaysOnTop
     End Sub
 
     ''' <summary>

@@ -365,7 +365,10 @@ Err_Form_Unload:
             ' gss_CellValidating sets this flag to 1 when a cell really changes, so untouched rows
             ' are skipped. Column 7 holds the point's handle.
             If GetValueCell(i, 8) = 1 Then
+                ' A handle that no longer resolves skips the row, so no other point gets its data.
+                AcadPt = Nothing
                 AcadPt = cadApp.ActiveDocument.HandleToObject(GetValueCell(i, 7))
+                If AcadPt Is Nothing Then Continue For
 
                 Call SetActiveCell(i, 1) 'con row argument
                 ' Rows whose number cell is painted LightSalmon keep their data under the
@@ -500,7 +503,7 @@ Err_Form_Unload:
                 ' format.
                 sExtension = IO.Path.GetExtension(diagfilesave.FileName)
 
-                Select Case sExtension
+                Select Case LCase(sExtension)
                     Case ".xlsx" : wb.ActiveWorkbook.SaveAs(diagfilesave.FileName, SpreadsheetGear.FileFormat.OpenXMLWorkbook)
                     Case ".txt" : wb.ActiveWorkbook.SaveAs(diagfilesave.FileName, SpreadsheetGear.FileFormat.UnicodeText)
                     Case ".csv" : wb.ActiveWorkbook.SaveAs(diagfilesave.FileName, SpreadsheetGear.FileFormat.CSV)
@@ -600,8 +603,9 @@ Err_Form_Unload:
                 For fix = 2 To UBound(objP)
                     If objP(fix) = 1005 Then
                         If objT(fix) <> "0" Then
+                            Err.Clear()
                             txx = cadApp.ActiveDocument.HandleToObject(objT(fix))
-                            If Not Err.Number Then
+                            If Err.Number = 0 Then
                                 ' gAcadVer is 2000 after IniEditPt, so Delete is the call taken.
                                 If gAcadVer = 14 Then txx.Erase() Else txx.Delete()
                             End If
@@ -625,7 +629,7 @@ Err_Form_Unload:
         If bDelRows Then
             For Each row In gss.SelectedRows  'Elimina filas
                 ProgressBar1.Value = i
-                sswidth = sswidth - GetRowHeight(i)
+                sswidth = sswidth - GetRowHeight(row.Index + 1)
                 gLthPt = gLthPt - 1
                 gss.Rows.Remove(row)
             Next
@@ -971,7 +975,7 @@ Err_Form_Unload:
         j = 0
 
         If mydatavi(0).Cells(4).Value Is Nothing Then MessageBox.Show("Valor nulo")
-        Dim compvial As String = UCase(mydatavi(0).Cells(4).Value.ToString)
+        Dim compvial As String = UCase(Convert.ToString(mydatavi(0).Cells(4).Value))
 
         ' lth counts rows consumed, and ndatp is the 1-based position of the group's first row.
         ' Example: sorted descriptions POSTE, POSTE, ARBOL give group 0 with mx 2 (rows 1 and 2)
@@ -982,7 +986,7 @@ Err_Form_Unload:
             lthArr = lthArr + 1
             mx = 1
 
-            Do While lth < gLthPt AndAlso UCase(mydatavi(lth).Cells(4).Value.ToString) = compvial 'Datos con misma descripción
+            Do While lth < gLthPt AndAlso UCase(Convert.ToString(mydatavi(lth).Cells(4).Value)) = compvial 'Datos con misma descripción
                 lth = lth + 1
                 mx = mx + 1
             Loop
@@ -1016,7 +1020,7 @@ Err_Form_Unload:
             ' j is the 1-based row after the group; when that row exists, its description seeds
             ' the next group.
             j = lth + 1
-            If j <= gLthPt Then compvial = UCase(mydatavi(j - 1).Cells(4).Value.ToString)
+            If j <= gLthPt Then compvial = UCase(Convert.ToString(mydatavi(j - 1).Cells(4).Value))
 
             ReDim Datp(mx - 1) 'Datos de punto
             For k = 0 To mx - 1
@@ -1316,7 +1320,7 @@ err_solin:
             Point = cadApp.ActiveDocument.HandleToObject(GetValueCell(row.Index + 1, 7))
             coords = Point.Coordinates
             ' Each pass appends one (x y) list; Z is not passed.
-            objVLax.EvalLispExpression("(setq *-l-* (append *-l-* (list (list " & coords(0) & " " & coords(1) & "))))")
+            objVLax.EvalLispExpression("(setq *-l-* (append *-l-* (list (list " & Str(coords(0)) & " " & Str(coords(1)) & "))))")
         Next
 
         Me.Hide()
@@ -1348,13 +1352,17 @@ Err_Loop:
         col = e.ColumnIndex + 1
 
         cellval = gss.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
-        ' An empty cell is accepted without any checks.
-        If cellval Is Nothing Then Exit Sub
+        ' An empty cell left empty is accepted without any checks; one filled in is checked and
+        ' marked like any other change.
+        If cellval Is Nothing Then
+            If e.FormattedValue = "" Then Exit Sub
+            cellval = ""
+        End If
 
         ' Columns 2 to 4 are X, Y and Z.
         If col >= 2 AndAlso col <= 4 Then 'valida datos numericos 
 
-            If IsNumeric(cellval) = False Then
+            If IsNumeric(e.FormattedValue) = False Then
                 MsgBox("Dato no válido.", , "Editor de Puntos")
                 e.Cancel = True
             Else
@@ -1426,7 +1434,7 @@ Err_Loop:
     ''' </summary>
     Private Sub gss_SortCompare(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewSortCompareEventArgs) Handles gss.SortCompare
         If e.Column.Index = 4 Then
-            e.SortResult = System.String.Compare(e.CellValue1.ToString, e.CellValue2.ToString)
+            e.SortResult = System.String.Compare(Convert.ToString(e.CellValue1), Convert.ToString(e.CellValue2))
             ' Equal descriptions fall back to the point number, which fixes their relative order.
             If e.SortResult = 0 Then e.SortResult = System.String.Compare(gss.Rows(e.RowIndex1).Cells(0).Value.ToString, gss.Rows(e.RowIndex2).Cells(0).Value.ToString)
             e.Handled = True

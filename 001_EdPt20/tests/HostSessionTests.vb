@@ -64,6 +64,17 @@ Public Class HostSessionTests
         GetType(Control).GetMethod("On" & eventName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
     End Sub
 
+    ' Runs action under a culture whose decimal separator is a comma.
+    Private Shared Sub InSpanish(action As Action)
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+
     ' Answers every modal form the plug-in opens while the action runs, so a test never waits on a
     ' user: a file dialog gets FileAnswer, the plug-in's own dialogs go to dialog when given, a
     ' message box gets Yes (or is closed), another dialog is accepted. Each form is answered once
@@ -87,7 +98,14 @@ Public Class HostSessionTests
                                            f.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - fileLabel.Top)).First().Text = FileAnswer
                                            f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
                                        ElseIf dialog IsNot Nothing AndAlso f.GetType().Assembly Is GetType(Tabpt).Assembly Then
-                                           dialog(f)
+                                           ' An answer that fails, or that the dialog refuses, closes it, so the test goes on to
+                                           ' fail instead of waiting.
+                                           Try
+                                               dialog(f)
+                                           Catch ex As Exception
+                                               Answered.Add(ex.Message)
+                                           End Try
+                                           If f.DialogResult = DialogResult.None Then f.Close()
                                        Else
                                            Dim yes = f.Controls.Find("accept", True).Concat(f.Controls.OfType(Of Button)().Where(Function(b) b.Text.Replace("&", "") = "Yes")).OfType(Of Button)().FirstOrDefault()
                                            If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
@@ -140,14 +158,19 @@ Public Class HostSessionTests
     <Fact>
     Public Sub UpdatingAnEditedRowMovesThePointAndItsTextsAndRewritesItsNumber()
         DismissingMessages(Sub()
-                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PC"})
                                Grid.CurrentCell = Grid.Rows(0).Cells(1)
                                Grid.BeginEdit(True)
                                Grid.EditingControl.Text = "15"
                                Grid.CurrentCell = Grid.Rows(0).Cells(0)
                                Grid.BeginEdit(True)
                                Grid.EditingControl.Text = "1A"
+                               Grid.CurrentCell = Grid.Rows(2).Cells(1)
+                               Grid.BeginEdit(True)
+                               Grid.EditingControl.Text = "55"
                                Grid.CurrentCell = Grid.Rows(1).Cells(0)
+                               ' A point erased from the drawing since the table was filled.
+                               pts(2).Delete()
                                Click("ActualPt")
                                Assert.Equal({15.0, 20.0, 1.0}, CType(pts(0).Coordinates, Double()))
                                Dim types As Object = Nothing, values As Object = Nothing
@@ -275,7 +298,8 @@ Public Class HostSessionTests
 
     <Fact>
     Public Sub InsertingABlockOnSelectedRowsPlacesOneReferencePerPointAndCanBeUndone()
-        Dim dib = BitConverter.GetBytes(40).Concat(BitConverter.GetBytes(2)).Concat(BitConverter.GetBytes(2)).Concat(BitConverter.GetBytes(1S)).Concat(BitConverter.GetBytes(24S)).Concat(New Byte(39) {}).ToArray()
+        ' A 100 x 60 bitmap, whose preview text runs past 32767 characters.
+        Dim dib = BitConverter.GetBytes(40).Concat(BitConverter.GetBytes(100)).Concat(BitConverter.GetBytes(60)).Concat(BitConverter.GetBytes(1S)).Concat(BitConverter.GetBytes(24S)).Concat(New Byte(24 + 18000 - 1) {}).ToArray()
         doc.Blocks.Add(New Double() {0, 0, 0}, "PTO").Preview = BitConverter.ToString(dib).Replace("-", "")
         Dim preview As Image = Nothing
         DismissingMessages(Sub()
@@ -286,7 +310,7 @@ Public Class HostSessionTests
                                Assert.Equal(2, refs.Count)
                                Assert.All(refs, Sub(b) Assert.Equal("PTO", b.Name))
                                Assert.Equal({{10.0, 20.0, 1.0}, {50.0, 60.0, 3.0}}.Cast(Of Double).ToArray(), refs.OrderBy(Function(b) b.InsertionPoint(0)).SelectMany(Function(b) b.InsertionPoint))
-                               Assert.Equal(2, preview.Width)
+                               Assert.Equal(100, preview.Width)
                                Click("DelBlks")
                                Assert.Empty(doc.ModelSpace.OfType(Of AcadBlockReference)())
                            End Sub,
@@ -516,7 +540,7 @@ Public Class HostSessionTests
         Dim readBack As String() = Nothing
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"}, {"3", 50.0, 60.0, 3.0, "PI"})
-                               Click("InsBlkPtDesc")
+                               InSpanish(Sub() Click("InsBlkPtDesc"))
                                Assert.Equal({"PI"}, readBack)
                                Assert.Equal("***DATPT", IO.File.ReadLines(FileAnswer).First())
                                Dim refs = doc.ModelSpace.OfType(Of AcadBlockReference)().ToList()
@@ -529,7 +553,7 @@ Public Class HostSessionTests
                                blocks.LstCve1.SelectedItem = "PI"
                                blocks.CmbL1L2.PerformClick()
                                blocks.LstBlk.SelectedItem = "PTO"
-                               blocks.TxbEscX.Text = "0.5"
+                               blocks.TxbEscX.Text = "0,5"
                                blocks.TxbEscX.Focus()
                                blocks.TxbEscY.Focus()
                                CType(blocks.Toolbar1.Items("Save"), ToolStripButton).PerformClick()
@@ -538,6 +562,45 @@ Public Class HostSessionTests
                                CType(blocks.Toolbar1.Items("Open"), ToolStripButton).PerformClick()
                                readBack = blocks.LstCve2.Items.Cast(Of String)().ToArray()
                                blocks.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAConfigurationFileDefinesAMissingBlockFromTheDrawingFileItNames()
+        Dim dwg = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dwg")
+        IO.File.WriteAllText(dwg, "")
+        FileAnswer = IO.Path.ChangeExtension(dwg, ".dpt")
+        IO.File.WriteAllLines(FileAnswer, {"***DATPT", "PI," & dwg & "," & IO.Path.GetFileNameWithoutExtension(dwg) & ",256,ByLayer,0,0,1,1,1,1,1,0,0,0,-1,0,0,0"})
+        DismissingMessages(Sub()
+                               Load({"1", 10.0, 20.0, 1.0, "PI"})
+                               Click("InsBlkPtDesc")
+                               Assert.Equal(IO.Path.GetFileNameWithoutExtension(dwg), Assert.Single(doc.ModelSpace.OfType(Of AcadBlockReference)()).Name)
+                           End Sub,
+                           Sub(f)
+                               Dim blocks = CType(f, FrmBlkPt)
+                               CType(blocks.Toolbar1.Items("Open"), ToolStripButton).PerformClick()
+                               blocks.CmbOK.PerformClick()
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PointsWithoutDescriptionAreReportedWhenGroupedAndSortedAndADescriptionTypedInIsWritten()
+        DismissingMessages(Sub()
+                               Dim pts = Load({"1", 10.0, 20.0, 1.0, ""}, {"2", 30.0, 40.0, 2.0, ""})
+                               doc.SendCommand("(TxtCellEdPt 1 5 nil) (TxtCellEdPt 2 5 nil) ")
+                               Answered.Clear()
+                               Click("UnePtDesc")
+                               Assert.Equal(2, Answered.Count)
+                               Grid.Sort(Grid.Columns(4), System.ComponentModel.ListSortDirection.Ascending)
+                               Grid.CurrentCell = Grid.Rows(0).Cells(4)
+                               Grid.BeginEdit(True)
+                               Grid.EditingControl.Text = "ARB"
+                               Grid.CurrentCell = Grid.Rows(0).Cells(0)
+                               Click("ActualPt")
+                               Click("UnePtDesc")
+                               Dim types As Object = Nothing, values As Object = Nothing
+                               pts(0).GetXData("CVL_PUNTO", types, values)
+                               Assert.Equal("ARB", values(2))
                            End Sub)
     End Sub
 
@@ -554,15 +617,15 @@ Public Class HostSessionTests
 
     <Fact>
     Public Sub ChoosingAColourAndALayerInTheLineDialogAppliesThemToTheLines()
-        doc.Lisp.ColorDialogAnswer = 3
+        doc.Lisp.ColorDialogAnswer = 155
         Dim swatch As Color
         DismissingMessages(Sub()
                                Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
                                SelectRows(0, 1)
-                               Click("UnePt")
-                               Assert.Equal(Color.FromArgb(255, 0, 255, 0), swatch)
+                               InSpanish(Sub() Click("UnePt"))
+                               Assert.Equal(Color.FromArgb(255, 64, 96, 128), swatch)
                                Dim line = Assert.Single(doc.ModelSpace.OfType(Of AcadLine)())
-                               Assert.Equal(3, line.color)
+                               Assert.Equal(155, line.color)
                                Assert.Equal("PUNTOS", line.Layer)
                            End Sub,
                            Sub(f)
@@ -605,12 +668,12 @@ Public Class HostSessionTests
     <Fact>
     Public Sub ShowingSelectedRowsInTheDrawingHandsTheirPointsToTheHostAndPickingPointsHandsBack()
         DismissingMessages(Sub()
-                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.0, 40.0, 2.0, "BM"})
+                               Load({"1", 10.0, 20.0, 1.0, "PI"}, {"2", 30.5, 40.0, 2.0, "BM"})
                                SelectRows(1)
-                               Click("SelRows")
+                               InSpanish(Sub() Click("SelRows"))
                                Assert.False(Table.Visible)
                                Dim handedOn = Assert.Single(CType(doc.Lisp.Evaluate("*-l-*"), Object()))
-                               Assert.Equal({30.0, 40.0}, CType(handedOn, Object()).Select(Function(v) CDbl(v)))
+                               Assert.Equal({30.5, 40.0}, CType(handedOn, Object()).Select(Function(v) CDbl(v)))
                                Assert.Contains("(locptseled *-l-*) ", doc.CommandLog)
                                Table.Show()
                                Click("SelPts")
