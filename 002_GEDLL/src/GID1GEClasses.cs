@@ -106,21 +106,29 @@ namespace GEDLL
 
         /// <summary>
         /// Compares coordinates with exact double equality, so points that differ only by rounding,
-        /// such as results of Rotate, compare unequal.
+        /// such as results of Rotate, compare unequal. Null equals only null.
         /// </summary>
         public static bool operator ==(CPointXY pt1, CPointXY pt2)
         {
+            if (object.ReferenceEquals(pt1, null) || object.ReferenceEquals(pt2, null))
+            {
+                return object.ReferenceEquals(pt1, pt2);
+            }
+
             return pt1.X == pt2.X && pt1.Y == pt2.Y;
         }
 
         public static bool operator !=(CPointXY pt1, CPointXY pt2)
         {
-            return pt1.X != pt2.X || pt1.Y != pt2.Y;
+            return !(pt1 == pt2);
         }
 
+        /// <summary>
+        /// Built from the coordinates, so points that Equals matches share a hash code.
+        /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return X.GetHashCode() ^ Y.GetHashCode();
         }
 
         /// <summary>
