@@ -11,6 +11,7 @@ using System.Windows.Forms;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Globalization;
 using System.Drawing.Imaging;
 using GMap.NET;
 using GMap.NET.MapProviders;
@@ -926,8 +927,8 @@ namespace GEDLL
 			LispString += (rbtnNorthHem.Checked)? " 0":" 1";
 			LispString += (rbtnUnitsMeters.Checked)? " 0":" 1";
 
-			LispString += " " + ntxbOffsetX.DoubleValue;
-			LispString += " " + ntxbOffsetY.DoubleValue;
+			LispString += " " + ntxbOffsetX.DoubleValue.ToString(CultureInfo.InvariantCulture);
+			LispString += " " + ntxbOffsetY.DoubleValue.ToString(CultureInfo.InvariantCulture);
 
             LispString += " " + this.m_EPSG.ToString();
 

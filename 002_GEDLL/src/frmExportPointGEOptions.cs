@@ -10,6 +10,7 @@
 using System;
 using System.ComponentModel;
 using System.Drawing;
+using System.Globalization;
 using System.Data;
 using System.Windows.Forms;
 
@@ -959,7 +960,7 @@ namespace GEDLL
         {
             _lispString = "(";
 
-            _lispString = _lispString + this.numIconScale.Value + " ";
+            _lispString = _lispString + this.numIconScale.Value.ToString(CultureInfo.InvariantCulture) + " ";
 
             // Exactly one of the three icon buttons is checked, so 0 stands for "vigente", 1 for
             // "objeto", and the final else for "definido".
@@ -986,7 +987,7 @@ namespace GEDLL
             _lispString = _lispString +
                 (Byte)((this.numIconOpacity.Value / 100) * 255) + ") ";
 
-            _lispString = _lispString + this.numTagScale.Value + " ";
+            _lispString = _lispString + this.numTagScale.Value.ToString(CultureInfo.InvariantCulture) + " ";
 
             // The tag group has only two buttons, so anything other than by-layer is written as 2,
             // the same code the icon uses for a defined colour.
@@ -1028,9 +1029,9 @@ namespace GEDLL
             // hemisphere written above are just whatever the disabled controls last held.
             _lispString = _lispString + this.m_EPSG.ToString() + " ";
             
-            _lispString = _lispString + ntxbOffsetX.DoubleValue + " ";
+            _lispString = _lispString + ntxbOffsetX.DoubleValue.ToString(CultureInfo.InvariantCulture) + " ";
 
-            _lispString = _lispString + ntxOffsetY.DoubleValue;
+            _lispString = _lispString + ntxOffsetY.DoubleValue.ToString(CultureInfo.InvariantCulture);
 
             _lispString = _lispString + ")";
         }

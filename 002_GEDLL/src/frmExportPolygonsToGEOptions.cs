@@ -10,6 +10,7 @@
  */
 using System;
 using System.Drawing;
+using System.Globalization;
 using System.ComponentModel;
 using System.Windows.Forms;
 using System.Data;
@@ -255,14 +256,14 @@ namespace GEDLL
             _lispString += rbtnNorthHem.Checked == true ? "0 " : "1 ";
             _lispString += rbtnUnitsMeters.Checked == true ? "0 " : "1 ";
             //Datos de curvas
-            _lispString += numDeflectionAngle.Value + " ";
-            _lispString += ntxbOffsetX.DoubleValue + " ";
-            _lispString += ntxOffsetY.DoubleValue + " ";
+            _lispString += numDeflectionAngle.Value.ToString(CultureInfo.InvariantCulture) + " ";
+            _lispString += ntxbOffsetX.DoubleValue.ToString(CultureInfo.InvariantCulture) + " ";
+            _lispString += ntxOffsetY.DoubleValue.ToString(CultureInfo.InvariantCulture) + " ";
             // The EPSG code is written alongside the zone and hemisphere items above, which
             // SetGridInfo may have derived from it.
             _lispString += m_EPSG.ToString() + " ";
-            _lispString += numLineWidth.Value + " ";
-            _lispString += ntxbMaxSegLength.DoubleValue + " ";
+            _lispString += numLineWidth.Value.ToString(CultureInfo.InvariantCulture) + " ";
+            _lispString += ntxbMaxSegLength.DoubleValue.ToString(CultureInfo.InvariantCulture) + " ";
             _lispString += "\"" + txbName.Text + "\" ";
             // Lines and arcs count as included only while their group is enabled, which follows
             // the open-polygon box; with open polygons off, both flags are 0 whatever the boxes

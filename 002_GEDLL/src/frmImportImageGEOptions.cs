@@ -12,6 +12,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Drawing;
+using System.Globalization;
 using System.Windows.Forms;
 using AMS.Profile;
 
@@ -197,10 +198,10 @@ namespace GEDLL
 			this.LispString += this.chkClipImage.Checked ? " 1" : " 0";
 
 			// max segment lengh
-			this.LispString += " " + this.ntxbMaxSegLength.DoubleValue; 
+			this.LispString += " " + this.ntxbMaxSegLength.DoubleValue.ToString(CultureInfo.InvariantCulture); 
 
 			// max deflection angle
-			this.LispString += " " + this.numDeflectionAngle.Value;
+			this.LispString += " " + this.numDeflectionAngle.Value.ToString(CultureInfo.InvariantCulture);
 
 			// UTM zone
 			this.LispString += " " + (int)this.numUTMZone.Value;
@@ -233,7 +234,7 @@ namespace GEDLL
 			this.LispString += " " + this.cboImageRes.SelectedIndex.ToString();
 			
 			// The margin percentage goes last, just before the closing parenthesis.
-			this.LispString += " " + this.numMargin.Value.ToString();
+			this.LispString += " " + this.numMargin.Value.ToString(CultureInfo.InvariantCulture);
 			// Add last end paranthesis
 			this.LispString += ")";
 

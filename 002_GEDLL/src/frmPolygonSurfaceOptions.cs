@@ -7,6 +7,7 @@
  * hemisphere buttons all rewrite. Accept builds the list, saves the settings and closes.
  */
 using System;
+using System.Globalization;
 using System.Windows.Forms;
 using AMS.Profile;
 
@@ -111,13 +112,13 @@ namespace GEDLL
             _lispString += rbtnNorthHem.Checked ? "0 " : "1 ";
             _lispString += rbtnUnitsMeters.Checked ? "0 " : "1 ";
             _lispString += chkShowGERegion.Checked ? "1 " : "0 ";
-            _lispString += ntxbElevationOffset.DoubleValue + " ";
+            _lispString += ntxbElevationOffset.DoubleValue.ToString(CultureInfo.InvariantCulture) + " ";
             // Enabled follows chkShowGERegion, so gridlines are sent as 1 only when the region is
             // shown too.
             _lispString += chkShowGridlines.Checked && chkShowGridlines.Enabled ? "1 " : "0 ";// si el checkbox de terreno no esta habilitado, es porque no hay terreno al cual hacerle el size, por lo tanto no se hacen lineas
             _lispString += rbtnTerrainMesh.Checked ? "1 " : "0 ";
-            _lispString += ntxbMaxSegLength.DoubleValue + " ";
-            _lispString += numDeflectionAngle.Value;
+            _lispString += ntxbMaxSegLength.DoubleValue.ToString(CultureInfo.InvariantCulture) + " ";
+            _lispString += numDeflectionAngle.Value.ToString(CultureInfo.InvariantCulture);
             _lispString += ")";
         }
 

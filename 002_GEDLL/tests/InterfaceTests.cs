@@ -209,6 +209,33 @@ namespace GEDLL.Tests
         }
 
         [Fact]
+        public void Dialogs_FractionsWrittenWithAPointUnderACommaLocale()
+        {
+            Interface ge = NewUTM14();
+            CultureInfo keep = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("es-ES");
+            try
+            {
+                AnswerDialog<frmPolygonSurfaceOptions>(f => AcceptWith(f, "ntxbElevationOffset"));
+                Assert.Contains(" 2.5 ", ge.ImportPolygonMeshFromGEOptions(0));
+                AnswerDialog<frmExportPolygonsToGEOptions>(f => AcceptWith(f, "ntxbMaxSegLength"));
+                Assert.Contains(" 2.5 ", ge.ExportPolygonsToGEOptions(0));
+                AnswerDialog<frmImportImageGEOptions>(f => AcceptWith(f, "ntxbMaxSegLength"));
+                Assert.Contains(" 2.5 ", ge.ImportImageFromGEOptions(0));
+            }
+            finally
+            {
+                CultureInfo.CurrentCulture = keep;
+            }
+        }
+
+        private static void AcceptWith(Form f, string box)
+        {
+            ((NumericTextBox)f.Controls.Find(box, true)[0]).DoubleValue = 2.5;
+            ((Button)f.Controls.Find("btnAccept", true)[0]).PerformClick();
+        }
+
+        [Fact]
         public void Images_PolygonImageWrittenWithItsBounds()
         {
             string file = TempFile(".png");
