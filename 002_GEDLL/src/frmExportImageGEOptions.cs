@@ -914,8 +914,8 @@ namespace GEDLL
 			else
 				LispString += " (" + "255 255 255" + ")";
 			
-			// The checkbox is enabled only for PNG by the format handler, but any colour-mode
-			// handler re-enables it.
+			// The checkbox is enabled only for PNG, by the format handler and the colour-mode
+			// handlers.
 			LispString += (grpBackGColor.Enabled && chkMakeBackGColorTransparent.Enabled && chkMakeBackGColorTransparent.Checked)? " 1":" 0";
 
 			// Name and description are placed between quotes, with any backslash or quote escaped.
@@ -944,7 +944,7 @@ namespace GEDLL
 
 		/// <summary>
 		/// In black-and-white mode the background colour choice is locked, so Accept emits 0 0 and
-		/// white. Transparency stays available.
+		/// white. Transparency stays available for PNG.
 		/// </summary>
 		private void rbtnColConvBW_CheckedChanged(object sender, System.EventArgs e)
 		{
@@ -955,7 +955,7 @@ namespace GEDLL
 				rbtnChangeBackColor.Enabled = false;
 				pboxBackGColor.Enabled = false;
 				btnDefineBackGColor.Enabled = false;
-				chkMakeBackGColorTransparent.Enabled = true;
+				chkMakeBackGColorTransparent.Enabled = (cboImageFormat.Text == "PNG")? true:false;
 			}
 		}
 
@@ -971,7 +971,7 @@ namespace GEDLL
 				rbtnChangeBackColor.Enabled = false;
 				pboxBackGColor.Enabled = false;
 				btnDefineBackGColor.Enabled = false;
-				chkMakeBackGColorTransparent.Enabled = true;
+				chkMakeBackGColorTransparent.Enabled = (cboImageFormat.Text == "PNG")? true:false;
 			}
 		}
 
@@ -988,7 +988,7 @@ namespace GEDLL
 				rbtnChangeBackColor.Enabled = true;
 				pboxBackGColor.Enabled = true;
 				btnDefineBackGColor.Enabled = true;
-				chkMakeBackGColorTransparent.Enabled = true;
+				chkMakeBackGColorTransparent.Enabled = (cboImageFormat.Text == "PNG")? true:false;
 			}
 		}
 
