@@ -160,6 +160,7 @@ namespace GEDLL
                 // makes NumericUpDown throw.
                 this.numUTMZone.Value = (decimal)fuz._utmZone;
             }
+            fuz.Dispose();
         }
 
         /// <summary>
@@ -1427,6 +1428,7 @@ namespace GEDLL
                         
                 SetGridInfo();
             }
+            fsgd.Dispose();
         }
 
         /// <summary>

@@ -275,6 +275,7 @@ namespace GEDLL
 			{
 				this.numUTMZone.Value = frmUTM._utmZone;
 			}
+			frmUTM.Dispose();
 		}
 		
 		/// <summary>
@@ -459,6 +460,7 @@ namespace GEDLL
 				this.SetGridInfo();
 
 			}
+			frm.Dispose();
 		}		
 
 		#region Windows Form Designer generated code

@@ -644,6 +644,7 @@ namespace GEDLL
 				if( frm.IsDisposed == false ) frm.Close(); 
 
 			}
+			frm.Dispose() ;
 		}
 
 		private void bthHelp_Click(object sender, System.EventArgs e)

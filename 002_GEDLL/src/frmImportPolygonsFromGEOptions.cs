@@ -705,6 +705,7 @@ namespace GEDLL
                 if(! frmTree.IsDisposed)
                     frmTree.Close();
             }
+            frmTree.Dispose();
 
         }
 
