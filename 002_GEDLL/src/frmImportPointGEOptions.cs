@@ -173,7 +173,7 @@ namespace GEDLL
 			// 
 			// btnAccept
 			// 
-			this.btnAccept.DialogResult = System.Windows.Forms.DialogResult.Cancel;
+			this.btnAccept.DialogResult = System.Windows.Forms.DialogResult.None;
 			this.btnAccept.Location = new System.Drawing.Point(42, 370);
 			this.btnAccept.Name = "btnAccept";
 			this.btnAccept.Size = new System.Drawing.Size(71, 26);
