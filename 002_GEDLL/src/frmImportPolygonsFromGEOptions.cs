@@ -622,8 +622,8 @@ namespace GEDLL
                 return;
             }
 
-            // When open polygons are included, at least one of fill or outline must be on.
-            if(chkOpenPolygon.Checked && ! chkFillPolygon.Checked && ! chkDrawOutline.Checked)
+            // When closed polygons are included, at least one of fill or outline must be on.
+            if(chkClosedPolygon.Checked && ! chkFillPolygon.Checked && ! chkDrawOutline.Checked)
             {
                 MessageBox.Show("Seleccione opción dibujar línea de contorno y/o rellenar polígono cerrado.", "Mensaje CivilCAD", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
