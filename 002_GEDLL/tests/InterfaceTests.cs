@@ -209,6 +209,32 @@ namespace GEDLL.Tests
         }
 
         [Fact]
+        public void Dialogs_ImportPolygonsHandsEachPickOnce()
+        {
+            // The viewer's own KML, looked for under local application data (Mono: XDG_DATA_HOME).
+            string keep = Environment.GetEnvironmentVariable("XDG_DATA_HOME"), data = TempFile("");
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", data);
+            try
+            {
+                string dir = Path.Combine(data, "Google", "GoogleEarth");
+                Directory.CreateDirectory(dir);
+                Interface ge = NewUTM14();
+                ge.DrawKmlPolygonGE(new double[] { 486000, 2148000, 0, 486100, 2148000, 0, 486100, 2148100, 0 }, "P1", "");
+                ge.WriteKmlFile(Path.Combine(dir, "myplaces.kml"));
+                AnswerDialog<frmImportPolygonsFromGEOptions>(f =>
+                {
+                    AnswerDialog<frmKmlTree>(t => t.AcceptButton.PerformClick());
+                    f.AcceptButton.PerformClick();
+                });
+                Assert.Single(ge.ImportPolygonsFromGEOptions(0).Split(new[] { "P1" }, StringSplitOptions.None).Skip(1));
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("XDG_DATA_HOME", keep);
+            }
+        }
+
+        [Fact]
         public void Dialogs_FractionsWrittenWithAPointUnderACommaLocale()
         {
             Interface ge = NewUTM14();
