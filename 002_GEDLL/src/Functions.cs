@@ -1,7 +1,8 @@
 /*
  * Shared helpers of the option forms: the help file provider, the folder the component runs from
- * (where AppConfig.cfg lives), the WGS84 UTM grid name and EPSG code of a zone, and the CAD color
- * index palette (RGBArray) that CPolygonXY.ColorIndex reads.
+ * (where AppConfig.cfg lives), the WGS84 UTM grid name and EPSG code of a zone, the escaping of
+ * typed text for the LISP list, and the CAD color index palette (RGBArray) that
+ * CPolygonXY.ColorIndex reads.
  */
 using System;
 using System.IO;
@@ -39,6 +40,15 @@ namespace GEDLL
         {
             EPSG = (south ? 32700 : 32600) + zone;
             gridName = "WGS 84 / UTM zone " + zone + (south ? "S" : "N");
+        }
+
+        /// <summary>
+        /// Escapes backslashes and double quotes, so text the user typed stays one quoted item of
+        /// a LISP list.
+        /// </summary>
+        public static string LispEscape(string text)
+        {
+            return text.Replace("\\", "\\\\").Replace("\"", "\\\"");
         }
 
         private static double[,] BuildRGBArray()

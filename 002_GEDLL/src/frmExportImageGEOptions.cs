@@ -919,8 +919,8 @@ namespace GEDLL
 			LispString += (grpBackGColor.Enabled && chkMakeBackGColorTransparent.Enabled && chkMakeBackGColorTransparent.Checked)? " 1":" 0";
 
 			// Name and description are placed between quotes, with any backslash or quote escaped.
-			LispString += " \"" + txbImageName.Text.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\"";
-			LispString += " \"" + txbImageDescription.Text.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\"";
+			LispString += " \"" + Functions.LispEscape(txbImageName.Text) + "\"";
+			LispString += " \"" + Functions.LispEscape(txbImageDescription.Text) + "\"";
 
 			LispString += " " + ((int) numUTMZone.Value).ToString();
 			// Hemisphere is 0 for north and 1 for south. Units are 0 for metres and 1 for feet.

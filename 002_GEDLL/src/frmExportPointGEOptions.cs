@@ -1010,7 +1010,7 @@ namespace GEDLL
                 (this.chkShowPointTag.Checked == true ? "1 " : "0 ");
 
             _lispString = _lispString + "\"" +
-                this.txbDescription.Text.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\" ";
+                Functions.LispEscape(this.txbDescription.Text) + "\" ";
 
             // Cast to int so the zone is written without a decimal part, for example 14.
             _lispString = _lispString + (int)this.numUTMZone.Value + " ";
@@ -1020,7 +1020,7 @@ namespace GEDLL
             _lispString = _lispString + (this.rbtnNorthHem.Checked == true ? "0 " : "1 ");
             _lispString = _lispString + (this.rbtnUnitsMeters.Checked == true ? "0 " : "1 ");
 
-            _lispString = _lispString + "\"" + this.txbName.Text.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\" ";
+            _lispString = _lispString + "\"" + Functions.LispEscape(this.txbName.Text) + "\" ";
             // Unlike the point-number flag above, this flag is 0 when the box is checked and 1
             // when it is cleared.
             _lispString = _lispString + (this.chkShowPtDescription.Checked == true ? "0 " : "1 ");

@@ -249,7 +249,7 @@ namespace GEDLL
             _lispString += "(" + pboxFillColor.BackColor.R + " " + pboxFillColor.BackColor.G + " "
                 + pboxFillColor.BackColor.B + " " + (byte)(numFillOpacity.Value / 100 * 255m) + ") ";
             //Datos del grupo
-            _lispString += "\"" + txbDescription.Text.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\" ";
+            _lispString += "\"" + Functions.LispEscape(txbDescription.Text) + "\" ";
             //Datum y sistema de coordenadas
             _lispString += (int)numUTMZone.Value + " ";
             // 0 means north and 1 south; the next item is 0 for metres and 1 for feet. Both are
@@ -265,7 +265,7 @@ namespace GEDLL
             _lispString += m_EPSG.ToString() + " ";
             _lispString += numLineWidth.Value.ToString(CultureInfo.InvariantCulture) + " ";
             _lispString += ntxbMaxSegLength.DoubleValue.ToString(CultureInfo.InvariantCulture) + " ";
-            _lispString += "\"" + txbName.Text.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\" ";
+            _lispString += "\"" + Functions.LispEscape(txbName.Text) + "\" ";
             // Lines and arcs count as included only while their group is enabled, which follows
             // the open-polygon box; with open polygons off, both flags are 0 whatever the boxes
             // show. The last item has no trailing space before the closing parenthesis.
