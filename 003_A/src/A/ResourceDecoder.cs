@@ -29,7 +29,6 @@ namespace A
 
         static private readonly System.IO.MemoryStream decryptBuffer = null;
         static private readonly System.IO.MemoryStream inflateBuffer = null;
-        static private readonly byte unusedFlag;
 
         static ResourceDecoder()
         {
@@ -121,15 +120,13 @@ namespace A
             // Header layout: byte 0 holds the flags and bytes 1 to 3 are skipped. Bit 2 then bit 8
             // select the decrypt and inflate stages, in that order.
             UInt16 flags = (UInt16)(input.ReadByte());
-            flags = (UInt16)(~flags);
-            flags = (UInt16)(~flags);
 
             for (int i = 1; i < 4; i++)
             { input.ReadByte(); }
 
             // Encrypted body: an 8-byte IV, an 8-byte key, then ciphertext to the end of the
             // stream.
-            if ((flags & (UInt16)2) != 0)
+            if ((flags & 2) != 0)
             {
                 System.Security.Cryptography.DESCryptoServiceProvider des = new System.Security.Cryptography.DESCryptoServiceProvider();
                 byte[] iv = new byte[8];
@@ -167,7 +164,6 @@ namespace A
                     }
                 }
                 decryptBuffer.Position = 0;
-                int lastRead;
 
                 System.Security.Cryptography.ICryptoTransform decryptor = des.CreateDecryptor();
 
@@ -187,7 +183,7 @@ namespace A
                     int written = decryptor.TransformBlock(inputBlock, 0, inputBlockSize, outputBlock, 0);
                     decryptBuffer.Write(outputBlock, 0, written);
                 }
-                lastRead = input.Read(inputBlock, 0, (int)(input.Length - position));
+                input.Read(inputBlock, 0, (int)(input.Length - position));
                 byte[] finalBlock = decryptor.TransformFinalBlock(inputBlock, 0, (int)(input.Length - position));
                 decryptBuffer.Write(finalBlock, 0, finalBlock.Length);
 
@@ -242,7 +238,7 @@ namespace A
             }
             // With neither flag set, the bytes after the 4-byte header are returned unchanged.
             byte[] remaining = new byte[input.Length - input.Position];
-            Int32 count = input.Read(remaining, 0, remaining.Length);
+            input.Read(remaining, 0, remaining.Length);
             return remaining;
 
         }

@@ -32,25 +32,25 @@ namespace A {
             int length = 0;
             if (((StringTable.Data[offset] & 128) 
                         == 0)) {
-                length = (int)(StringTable.Data[offset]);
+                length = StringTable.Data[offset];
                 offset = (offset + 1);
             }
             else {
                 if (((StringTable.Data[offset] & 64) 
                             == 0)) {
-                    length = ((int)((StringTable.Data[offset] & -129)) 
+                    length = ((StringTable.Data[offset] & -129) 
                                 <<8);
                     length = (length | StringTable.Data[(offset + 1)]);
                     offset = (offset + 2);
                 }
                 else {
-                    length = ((int)((StringTable.Data[offset] & -193)) 
+                    length = ((StringTable.Data[offset] & -193) 
                                 <<24);
-                    length = (length | ((int)(StringTable.Data[(offset + 1)]) 
+                    length = (length | (StringTable.Data[(offset + 1)] 
                                     <<16));
-                    length = (length | ((int)(StringTable.Data[(offset + 2)]) 
+                    length = (length | (StringTable.Data[(offset + 2)] 
                                     <<8));
-                    length = (length | ((int)(StringTable.Data[(offset + 3)])));
+                    length = (length | (StringTable.Data[(offset + 3)]));
                     offset = (offset + 4);
                 }
             }
