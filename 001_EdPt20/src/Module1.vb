@@ -322,7 +322,7 @@ Module Module1
     ''' </summary>
     Public Sub ValData()                                        ' Validación de datos
         Dim rw, ij As Integer
-        Dim i, j, xatcnt, weatcnt As Short
+        Dim i, j, coordRepCnt, numRepCnt As Short
         Dim Ax As String = ""
         Dim rn As String
         Dim Ex, Ny As Double
@@ -333,8 +333,8 @@ Module Module1
         ' is Y.
         Ex = GetValueCell(1, 2)                                 ' 1er. registro de la X
         Ny = GetValueCell(1, 3)                                 ' 1er. registro de la Y
-        weatcnt = 0
-        xatcnt = 0
+        numRepCnt = 0
+        coordRepCnt = 0
         ' Rows are sorted by coordinates, so matching points sit next to each other. The inner
         ' While advances j over a whole run, and the For then continues from the row after the
         ' run.
@@ -345,17 +345,17 @@ Module Module1
             ' the run. For example, 100.0004 and 100.0009 fall in the same run as 100.0000.
             While j < gLthPt AndAlso Math.Abs(Ex - GetValueCell(j + 1, 2)) < 0.001 AndAlso Math.Abs(Ny - GetValueCell(j + 1, 3)) < 0.001
                 j = j + 1
-                xatcnt = xatcnt + 1
+                coordRepCnt = coordRepCnt + 1
             End While
             ' The run spans rows i to j. These are turned into 0-based indices to paint their X
-            ' and Y cells red. The extra increment means a run of 3 rows adds 3 to xatcnt: 2 from
+            ' and Y cells red. The extra increment means a run of 3 rows adds 3 to coordRepCnt: 2 from
             ' the While and 1 here.
             If i <> j Then                                      ' Hay puntos repetidos
                 For ij = i - 1 To j - 1
                     gss.Rows(ij).Cells(1).Style.ForeColor = Color.Red
                     gss.Rows(ij).Cells(2).Style.ForeColor = Color.Red
                 Next
-                xatcnt = xatcnt + 1
+                coordRepCnt = coordRepCnt + 1
             End If
             ' Loads the next row's X and Y as the reference point for the next run.
             If j + 1 <= gLthPt Then
@@ -371,13 +371,13 @@ Module Module1
             i = j
             While j < gLthPt AndAlso StrComp(rn, "") <> 0 AndAlso StrComp(rn, Trim(CStr(GetValueCell(j + 1, 1))), CompareMethod.Text) = 0
                 j = j + 1
-                weatcnt = weatcnt + 1
+                numRepCnt = numRepCnt + 1
             End While
             If i <> j Then
                 For ij = i - 1 To j - 1
                     gss.Rows(ij).Cells(0).Style.ForeColor = Color.Red
                 Next
-                weatcnt = weatcnt + 1
+                numRepCnt = numRepCnt + 1
             End If
             If j + 1 <= gLthPt Then
                 rn = Trim(CStr(GetValueCell(j + 1, 1)))
@@ -387,19 +387,19 @@ Module Module1
         gbPtCoordRep = False
         ' Str puts a leading space before positive counts, so the message reads "Existen  3 ..."
         ' with two spaces.
-        If weatcnt <> 0 Then
+        If numRepCnt <> 0 Then
             gbPtNumRep = True
-            Ax = "Existen " & Str(weatcnt) & " números de punto repetidos. "
+            Ax = "Existen " & Str(numRepCnt) & " números de punto repetidos. "
         End If
-        If xatcnt <> 0 Then
+        If coordRepCnt <> 0 Then
             gbPtCoordRep = True
-            If weatcnt <> 0 Then
-                Ax = Ax & Str(xatcnt) & " puntos con coordenadas repetidas."
+            If numRepCnt <> 0 Then
+                Ax = Ax & Str(coordRepCnt) & " puntos con coordenadas repetidas."
             Else
-                Ax = "Existen " & Str(xatcnt) & " puntos con coordenadas repetidas."
+                Ax = "Existen " & Str(coordRepCnt) & " puntos con coordenadas repetidas."
             End If
         End If
-        If xatcnt <> 0 Or weatcnt <> 0 Then
+        If coordRepCnt <> 0 Or numRepCnt <> 0 Then
             MsgBox(Ax, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Editor de Puntos")
         End If
     End Sub
