@@ -857,7 +857,7 @@ Module Module1
         On Error Resume Next
         OpenFileDatPt = False
         fNum = FreeFile()
-        Dim openDlg As New OpenFileDialog, i0 As Integer
+        Dim openDlg As New OpenFileDialog, lineNum As Integer
         Dim saveDlg As New SaveFileDialog
         Dim lrw As Boolean
         Dim rsp As Short
@@ -894,7 +894,7 @@ Module Module1
         End If
         ' Counts data lines from 1, with the header not included, for the line number shown in
         ' messages.
-        i0 = 1
+        lineNum = 1
         Do While Not EOF(fNum)
             linein = LineInput(fNum)
             Entsel = Split(linein, ",")
@@ -903,7 +903,7 @@ Module Module1
             ' invalid.
             i = UBound(Entsel)
             If i <> 18 Then
-                rsp = MsgBox("Datos inválidos en línea " & CStr(i0) & ". Continuar?", vbYesNo, "Editor de puntos")
+                rsp = MsgBox("Datos inválidos en línea " & CStr(lineNum) & ". Continuar?", vbYesNo, "Editor de puntos")
                 If rsp = vbNo Then FileClose(fNum) : GoTo lab_2
             Else
                 ' When gbSelPt is False, the description must already exist in gBlkDat. GetDatPt
@@ -1003,7 +1003,7 @@ Module Module1
             End If
 lab_1:
             lrw = False
-            i0 = i0 + 1
+            lineNum = lineNum + 1
         Loop
         FileClose(fNum)
         ' Types that were already in LstCve2 stay selected along with those just loaded. Both
