@@ -360,31 +360,31 @@ MsgOK_Err:
     Private Sub CmbSelFile_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmbSelFile.Click
 
         Dim VLAX As New VLAX
-        Dim s1 As String
-        Dim Files
-        Dim FirstName As String
-        Dim LastName As String
-        Dim LineString1 As String
+        Dim dwgFile As String
+        Dim pathParts
+        Dim fileName As String
+        Dim baseName As String
+        Dim insertExpr As String
 
-        s1 = SelectDwgFile()
-        If s1 = "" Then Exit Sub
+        dwgFile = SelectDwgFile()
+        If dwgFile = "" Then Exit Sub
 
         ' Builds a LISP call that turns CMDECHO off, runs _INSERT with the quoted file path
         ' followed by nil, and turns CMDECHO back on. Backslashes are doubled and quotes escaped
         ' so the path survives as a LISP string.
-        LineString1 = "(progn (setvar " & Chr(34) & "CMDECHO" & Chr(34) & " 0)(command " & Chr(34) & "_INSERT" & Chr(34) & " " & Chr(34) & Replace(Replace(s1, "\", "\\"), Chr(34), "\" & Chr(34)) & Chr(34) & " nil)(setvar " & Chr(34) & "CMDECHO" & Chr(34) & " 1))"
-        VLAX.EvalLispExpression(LineString1)
+        insertExpr = "(progn (setvar " & Chr(34) & "CMDECHO" & Chr(34) & " 0)(command " & Chr(34) & "_INSERT" & Chr(34) & " " & Chr(34) & Replace(Replace(dwgFile, "\", "\\"), Chr(34), "\" & Chr(34)) & Chr(34) & " nil)(setvar " & Chr(34) & "CMDECHO" & Chr(34) & " 1))"
+        VLAX.EvalLispExpression(insertExpr)
 
 
         With BlkData
-            .fname = s1
+            .fname = dwgFile
 
-            Files = Split(s1, "\")
-            FirstName = Files(UBound(Files))
+            pathParts = Split(dwgFile, "\")
+            fileName = pathParts(UBound(pathParts))
             ' Takes the block name from the last path part minus its final four characters, so
             ' C:\sym\arbol.dwg gives arbol.
-            LastName = Mid(FirstName, 1, Len(FirstName) - 4)
-            .blkName = LastName
+            baseName = Mid(fileName, 1, Len(fileName) - 4)
+            .blkName = baseName
         End With
 
         ' Rebuilds the block list so the newly loaded definition can be selected by name on the
