@@ -135,7 +135,7 @@ Friend Class ClsBlkView
                 mvarBuffer(v) = CByte("&H" & Mid(Value, j, 2))
                 v = v + 1
             Next
-            mvarPictureType = 2
+            mvarPictureType = IVW_PREVIEWBITMAP
             mvarPicture = GetBitmapPreview()
         End Set
     End Property
@@ -218,7 +218,7 @@ Friend Class ClsBlkView
         Dim bmpHdr As BITMAPINFOHEADER
         Dim fileNum As Short
 
-        If mvarPictureType = 2 Then
+        If mvarPictureType = IVW_PREVIEWBITMAP Then
             bmpHdr.biSize = BitConverter.ToInt32(mvarBuffer, 0)
             bmpHdr.biWidth = BitConverter.ToInt32(mvarBuffer, 4)
             bmpHdr.biHeight = BitConverter.ToInt32(mvarBuffer, 8)
@@ -241,7 +241,7 @@ Friend Class ClsBlkView
 
         fileNum = FreeFile()
         FileOpen(fileNum, mvarFileName, OpenMode.Binary)
-        If mvarPictureType = 2 Then
+        If mvarPictureType = IVW_PREVIEWBITMAP Then
             FilePut(fileNum, bmpFile)
         End If
         FilePut(fileNum, mvarBuffer)
@@ -262,7 +262,7 @@ Friend Class ClsBlkView
         Dim bmpHdr As BITMAPINFOHEADER
         Dim dib As System.Drawing.Bitmap
 
-        If mvarPictureType = 2 Then
+        If mvarPictureType = IVW_PREVIEWBITMAP Then
             bmpHdr.biSize = BitConverter.ToInt32(mvarBuffer, 0)
             bmpHdr.biWidth = BitConverter.ToInt32(mvarBuffer, 4)
             bmpHdr.biHeight = BitConverter.ToInt32(mvarBuffer, 8)
