@@ -251,7 +251,7 @@ Module Module1
         For i = 1 To 6
             wd = wd + gss.Columns(i - 1).Width
         Next i
-        sswidth = CInt(wd)
+        sswidth = wd
         rh = 0
         ' Adds up the heights of the first gLthPt rows.
         For i = 1 To gLthPt

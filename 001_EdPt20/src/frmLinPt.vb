@@ -280,10 +280,10 @@ Err_CmbOK_Click:
         ' objlin 1 gives a lightweight polyline; any other nonzero value gives a 3D polyline.
         If BlkD.objlin = 1 Then
             plLin = cadApp.ActiveDocument.ModelSpace.AddLightWeightPolyline(Vtx)
-            ObjLin = DirectCast(plLin, AcadEntity)
+            ObjLin = plLin
         Else
             plLin3D = cadApp.ActiveDocument.ModelSpace.Add3DPoly(Vtx)
-            ObjLin = DirectCast(plLin3D, AcadEntity)
+            ObjLin = plLin3D
         End If
         ObjLin.Layer = BlkD.Layer
         ObjLin.color = BlkD.Color
@@ -348,11 +348,11 @@ Err_CmbOK_Click:
 
                 Me.CmbSelColor.BackColor = Color.FromArgb(270)
             Else
-                Me.LblColor.Text = CInt(cclr)
+                Me.LblColor.Text = cclr
                 Me.CmbSelColor.BackColor = ACItoRGB(cclr)
             End If
             ' 256 and 0 are stored as given, so ByLayer and ByBlock survive in the record.
-            gBlkDat(gIndx).Color = CShort(cclr)
+            gBlkDat(gIndx).Color = cclr
         End If
         Me.Focus()
     End Sub
