@@ -502,24 +502,20 @@ Module Module1
     ''' </summary>
     Public Function AcadColorDialog() As Short                  ' Interface de colores Acad
         Dim Vl As VLAX
-        Dim clr As Short
         Vl = New VLAX
         ' The result is kept in the Lisp variable clr so that the second expression can test it
         ' for nil.
         Vl.EvalLispExpression("(setq clr (acad_colordlg 1))")
-        clr = Vl.EvalLispExpression("(if (= clr nil)(setq clr -1)(setq clr clr))")
-        Return clr
+        Return Vl.EvalLispExpression("(if (= clr nil)(setq clr -1)(setq clr clr))")
     End Function
     ''' <summary>
     ''' Shows AutoCAD's getfiled dialog titled "Seleccione símbolo", with no default file and
     ''' filtered to the dwg extension, and returns what the Lisp evaluation gives back.
     ''' </summary>
     Public Function SelectDwgFile() As String                   ' Selección de archivo dwg
-        Dim rtns As String
         Dim Vl As VLAX
         Vl = New VLAX
-        rtns = Vl.EvalLispExpression("(getfiled ""Seleccione símbolo"" """" ""dwg"" 0)")
-        Return rtns
+        Return Vl.EvalLispExpression("(getfiled ""Seleccione símbolo"" """" ""dwg"" 0)")
     End Function
     ''' <summary>
     ''' Fills the colour table used by ACItoRGB. Each entry is three space-separated fractions from
@@ -1157,8 +1153,7 @@ lab_2:
         Next
     End Sub
     Public Function GetAcadWindow(hwnd As IntPtr) As IWin32Window
-        Dim handle As New WindowWrapper(hwnd)
-        Return handle
+        Return New WindowWrapper(hwnd)
     End Function
 
     ''' <summary>
@@ -1166,9 +1161,7 @@ lab_2:
     ''' Nothing for an empty cell.
     ''' </summary>
     Public Function GetValueCell(ByVal nR As Integer, ByVal nCol As Integer) As Object          ' Obtener valor dataGridView
-        Dim obv As Object
-        obv = gss.Rows(nR - 1).Cells(nCol - 1).Value
-        Return obv
+        Return gss.Rows(nR - 1).Cells(nCol - 1).Value
     End Function
 
 End Module
