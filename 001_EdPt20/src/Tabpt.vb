@@ -544,7 +544,7 @@ Err_Form_Unload:
 
         Dim RetVal As Short
         Dim i As Integer
-        Dim fix As Short
+        Dim nXd As Short
         Dim pt1 As Autodesk.AutoCAD.Interop.Common.AcadPoint
         Dim txx As Autodesk.AutoCAD.Interop.Common.AcadText
         Dim objP, objT As Object
@@ -600,18 +600,18 @@ Err_Form_Unload:
                 ' Entries from index 2 on whose type code is 1005 carry handles of the point's
                 ' texts. Each handle other than "0" is resolved and that text deleted before the
                 ' point itself.
-                For fix = 2 To UBound(objP)
-                    If objP(fix) = 1005 Then
-                        If objT(fix) <> "0" Then
+                For nXd = 2 To UBound(objP)
+                    If objP(nXd) = 1005 Then
+                        If objT(nXd) <> "0" Then
                             Err.Clear()
-                            txx = cadApp.ActiveDocument.HandleToObject(objT(fix))
+                            txx = cadApp.ActiveDocument.HandleToObject(objT(nXd))
                             If Err.Number = 0 Then
                                 ' gAcadVer is 2000 after IniEditPt, so Delete is the call taken.
                                 If gAcadVer = 14 Then txx.Erase() Else txx.Delete()
                             End If
                         End If
                     End If
-                Next fix
+                Next nXd
 
                 If gAcadVer = 14 Then pt1.Erase() Else pt1.Delete()
 
@@ -674,7 +674,7 @@ Err_Form_Unload:
     Private Sub DelPtCoordRep()
         On Error Resume Next
 
-        Dim nLthPt As Integer, nLthx As Integer, fix2 As Integer, fix As Integer, csx As Double, csy As Double
+        Dim nLthPt As Integer, nLthx As Integer, nRow As Integer, nXd As Integer, csx As Double, csy As Double
         Dim AcadPt As Autodesk.AutoCAD.Interop.Common.AcadPoint
         Dim txx As Autodesk.AutoCAD.Interop.Common.AcadText
         Dim objtxt, objP As Object
@@ -691,42 +691,42 @@ Err_Form_Unload:
         For nLthPt = 1 To gLthPt
             ProgressBar1.Value = nLthPt
 
-            fix2 = nLthPt + 1
-            ' fix2 stays on the same index after each removal, because RemoveAt shifts the next
+            nRow = nLthPt + 1
+            ' nRow stays on the same index after each removal, because RemoveAt shifts the next
             ' row into it. Example: rows 5, 6 and 7 share X and Y. Row 6 is deleted, old row 7
             ' becomes row 6 and is tested and deleted in turn, and row 5 survives. gLthPt is
             ' decremented inside the loop, so this bound follows the shrinking grid.
-            Do While fix2 <= gLthPt AndAlso Math.Abs(csx - GetValueCell(fix2, 2)) < 0.001 AndAlso Math.Abs(csy - GetValueCell(fix2, 3)) < 0.001
+            Do While nRow <= gLthPt AndAlso Math.Abs(csx - GetValueCell(nRow, 2)) < 0.001 AndAlso Math.Abs(csy - GetValueCell(nRow, 3)) < 0.001
 
                 nLthx = nLthx + 1
 
                 ' The XData name is chosen by the same LightSalmon rule as in EditDatPt, and the
                 ' texts named by handle entries are deleted before the point.
-                AcadPt = cadApp.ActiveDocument.HandleToObject(GetValueCell(fix2, 7))
+                AcadPt = cadApp.ActiveDocument.HandleToObject(GetValueCell(nRow, 7))
 
-                If gss.Rows(fix2 - 1).Cells(0).Style.BackColor = Color.LightSalmon Then
+                If gss.Rows(nRow - 1).Cells(0).Style.BackColor = Color.LightSalmon Then
                     AcadPt.GetXData("CVL_PT_PROY", objP, objtxt)
                 Else
                     AcadPt.GetXData("CVL_PUNTO", objP, objtxt)
                 End If
 
-                For fix = 2 To UBound(objP)
-                    If objP(fix) = 1005 Then
-                        If objtxt(fix) <> "0" Then
-                            txx = cadApp.ActiveDocument.HandleToObject(objtxt(fix))
+                For nXd = 2 To UBound(objP)
+                    If objP(nXd) = 1005 Then
+                        If objtxt(nXd) <> "0" Then
+                            txx = cadApp.ActiveDocument.HandleToObject(objtxt(nXd))
                             If txx IsNot Nothing Then
                                 If gAcadVer = 14 Then txx.Erase() Else txx.Delete()
                             End If
                         End If
                     End If
-                Next fix
+                Next nXd
 
                 AcadPt.Delete()
-                sswidth = sswidth - GetRowHeight(fix2)
+                sswidth = sswidth - GetRowHeight(nRow)
                 gLthPt = gLthPt - 1
                 ' Drawing object, counters and grid row are removed together, so row numbers and
                 ' handles stay aligned.
-                gss.Rows.RemoveAt(fix2 - 1)
+                gss.Rows.RemoveAt(nRow - 1)
             Loop
 
             ' The next run starts from the row after the kept one.
@@ -749,7 +749,7 @@ Err_Form_Unload:
     Private Sub DelPtNumRep()
         On Error Resume Next
 
-        Dim nLthPt As Integer, nLthx As Integer, fix2 As Integer, fix As Integer
+        Dim nLthPt As Integer, nLthx As Integer, nRow As Integer, nXd As Integer
         Dim AcadPt As Autodesk.AutoCAD.Interop.Common.AcadPoint
         Dim txx As Autodesk.AutoCAD.Interop.Common.AcadText
         Dim objtxt, objP As Object, str As String
@@ -767,32 +767,32 @@ Err_Form_Unload:
 
             ProgressBar1.Value = nLthPt
 
-            fix2 = nLthPt + 1
+            nRow = nLthPt + 1
             ' 'P1' and 'p1 ' count as the same number; the first row of each run is kept.
-            Do While fix2 <= gLthPt AndAlso StrComp(str, "") <> 0 AndAlso StrComp(str, Trim(GetValueCell(fix2, 1)), vbTextCompare) = 0
+            Do While nRow <= gLthPt AndAlso StrComp(str, "") <> 0 AndAlso StrComp(str, Trim(GetValueCell(nRow, 1)), vbTextCompare) = 0
 
-                AcadPt = cadApp.ActiveDocument.HandleToObject(GetValueCell(fix2, 7))
-                If gss.Rows(fix2 - 1).Cells(0).Style.BackColor = Color.LightSalmon Then
+                AcadPt = cadApp.ActiveDocument.HandleToObject(GetValueCell(nRow, 7))
+                If gss.Rows(nRow - 1).Cells(0).Style.BackColor = Color.LightSalmon Then
                     AcadPt.GetXData("CVL_PT_PROY", objP, objtxt)
                 Else
                     AcadPt.GetXData("CVL_PUNTO", objP, objtxt)
                 End If
 
-                For fix = 2 To UBound(objP)
-                    If objP(fix) = 1005 Then
-                        If objtxt(fix) <> "0" Then
-                            txx = cadApp.ActiveDocument.HandleToObject(objtxt(fix))
+                For nXd = 2 To UBound(objP)
+                    If objP(nXd) = 1005 Then
+                        If objtxt(nXd) <> "0" Then
+                            txx = cadApp.ActiveDocument.HandleToObject(objtxt(nXd))
                             If txx IsNot Nothing Then
                                 If gAcadVer = 14 Then txx.Erase() Else txx.Delete()
                             End If
                         End If
                     End If
-                Next fix
+                Next nXd
 
                 AcadPt.Delete()
-                sswidth = sswidth - GetRowHeight(fix2)
+                sswidth = sswidth - GetRowHeight(nRow)
                 gLthPt = gLthPt - 1
-                gss.Rows.RemoveAt(fix2 - 1)
+                gss.Rows.RemoveAt(nRow - 1)
                 nLthx = nLthx + 1
             Loop
 
