@@ -844,7 +844,7 @@ Module Module1
         Dim BlkD As New BlkData
         Dim i As Integer
         Dim fas, blkname As String
-        Dim Entsel() As String
+        Dim fields() As String
         Dim fNum As Short
         Dim AutLine As AcadLineType
         Dim blk As AcadBlock
@@ -893,11 +893,11 @@ Module Module1
         lineNum = 1
         Do While Not EOF(fNum)
             linein = LineInput(fNum)
-            Entsel = Split(linein, ",")
+            fields = Split(linein, ",")
             ' A valid line has exactly 19 comma-separated fields, so UBound is 18. A comma inside
             ' any field, such as the description, changes the count and the line is reported as
             ' invalid.
-            i = UBound(Entsel)
+            i = UBound(fields)
             If i <> 18 Then
                 rsp = MsgBox("Datos inválidos en línea " & CStr(lineNum) & ". Continuar?", vbYesNo, "Editor de puntos")
                 If rsp = vbNo Then FileClose(fNum) : GoTo lab_2
@@ -907,8 +907,8 @@ Module Module1
                 ' later overwrite it. When gbSelPt is True, lrw is set for every line, so no entry
                 ' is changed.
                 If Not gbSelPt Then
-                    If Not GetDatPt(Entsel(0), BlkD) Then
-                        rsp = MsgBox("Clave " & Entsel(0) & " no existe. Continuar?", vbYesNo, "Editor de puntos")
+                    If Not GetDatPt(fields(0), BlkD) Then
+                        rsp = MsgBox("Clave " & fields(0) & " no existe. Continuar?", vbYesNo, "Editor de puntos")
                         If rsp = vbNo Then FileClose(fNum) : GoTo lab_2
                         lrw = True
                     End If
@@ -920,8 +920,8 @@ Module Module1
                 ' line is skipped.
                 If gbFrmBlkPt Then
                     If Not lrw Then
-                        fas = Entsel(1)
-                        blkname = Entsel(2)
+                        fas = fields(1)
+                        blkname = fields(2)
                         blk = Nothing
                         On Error Resume Next
                         blk = cadApp.ActiveDocument.Blocks.Item(blkname)
@@ -950,34 +950,34 @@ Module Module1
                 BlkD.Initialize()
                 BlkD.fname = fas
                 BlkD.blkName = blkname
-                BlkD.Color = CInt(Entsel(3))
-                BlkD.LineType = Entsel(4)
-                BlkD.Layer = Entsel(5)
-                BlkD.Rot = Double.Parse(Entsel(6), Globalization.CultureInfo.InvariantCulture)
-                BlkD.EscXYZ(0) = Double.Parse(Entsel(7), Globalization.CultureInfo.InvariantCulture)
-                BlkD.EscXYZ(1) = Double.Parse(Entsel(8), Globalization.CultureInfo.InvariantCulture)
-                BlkD.EscXYZ(2) = Double.Parse(Entsel(9), Globalization.CultureInfo.InvariantCulture)
-                BlkD.Width = Double.Parse(Entsel(10), Globalization.CultureInfo.InvariantCulture)
-                BlkD.Height = Double.Parse(Entsel(11), Globalization.CultureInfo.InvariantCulture)
-                BlkD.OffXYZ(0) = Double.Parse(Entsel(12), Globalization.CultureInfo.InvariantCulture)
-                BlkD.OffXYZ(1) = Double.Parse(Entsel(13), Globalization.CultureInfo.InvariantCulture)
-                BlkD.OffXYZ(2) = Double.Parse(Entsel(14), Globalization.CultureInfo.InvariantCulture)
-                BlkD.bEsc = CBool(Entsel(15))
-                BlkD.bElev = CBool(Entsel(16))
-                BlkD.bClosePol = CBool(Entsel(17))
-                BlkD.objlin = CShort(Entsel(18))
+                BlkD.Color = CInt(fields(3))
+                BlkD.LineType = fields(4)
+                BlkD.Layer = fields(5)
+                BlkD.Rot = Double.Parse(fields(6), Globalization.CultureInfo.InvariantCulture)
+                BlkD.EscXYZ(0) = Double.Parse(fields(7), Globalization.CultureInfo.InvariantCulture)
+                BlkD.EscXYZ(1) = Double.Parse(fields(8), Globalization.CultureInfo.InvariantCulture)
+                BlkD.EscXYZ(2) = Double.Parse(fields(9), Globalization.CultureInfo.InvariantCulture)
+                BlkD.Width = Double.Parse(fields(10), Globalization.CultureInfo.InvariantCulture)
+                BlkD.Height = Double.Parse(fields(11), Globalization.CultureInfo.InvariantCulture)
+                BlkD.OffXYZ(0) = Double.Parse(fields(12), Globalization.CultureInfo.InvariantCulture)
+                BlkD.OffXYZ(1) = Double.Parse(fields(13), Globalization.CultureInfo.InvariantCulture)
+                BlkD.OffXYZ(2) = Double.Parse(fields(14), Globalization.CultureInfo.InvariantCulture)
+                BlkD.bEsc = CBool(fields(15))
+                BlkD.bElev = CBool(fields(16))
+                BlkD.bClosePol = CBool(fields(17))
+                BlkD.objlin = CShort(fields(18))
                 BlkD.Selected = True
                 ' ByLayer and ByBlock are not looked up, compared case-sensitively. Any other
                 ' linetype must exist in the drawing, or ByLayer is used in its place once the
                 ' user agrees.
-                If StrComp(Entsel(4), "ByLayer", 0) <> 0 Then
-                    If StrComp(Entsel(4), "ByBlock", 0) <> 0 Then
+                If StrComp(fields(4), "ByLayer", 0) <> 0 Then
+                    If StrComp(fields(4), "ByBlock", 0) <> 0 Then
                         AutLine = Nothing
                         On Error Resume Next
-                        AutLine = cadApp.ActiveDocument.Linetypes.Item(Entsel(4))
+                        AutLine = cadApp.ActiveDocument.Linetypes.Item(fields(4))
                         On Error GoTo 0
                         If AutLine Is Nothing Then
-                            rsp = MsgBox("Tipo de línea " & Entsel(4) & " no encontrado. Se sustituirá" & Chr(13) & "por tipo de línea por capa. Continuar?", vbYesNo, "Editor de puntos")
+                            rsp = MsgBox("Tipo de línea " & fields(4) & " no encontrado. Se sustituirá" & Chr(13) & "por tipo de línea por capa. Continuar?", vbYesNo, "Editor de puntos")
                             If rsp = vbNo Then FileClose(fNum) : GoTo lab_2
                             BlkD.LineType = "ByLayer"
                         End If
@@ -986,10 +986,10 @@ Module Module1
                 ' A layer missing from the drawing is replaced by layer "0" once the user agrees.
                 lay = Nothing
                 On Error Resume Next
-                lay = cadApp.ActiveDocument.Layers.Item(Entsel(5))
+                lay = cadApp.ActiveDocument.Layers.Item(fields(5))
                 On Error GoTo 0
                 If lay Is Nothing Then
-                    rsp = MsgBox("Capa " & Entsel(5) & " no encontrada." & Chr(13) & "Se sustitituirá por capa 0. Continuar?", vbYesNo, "Editor de puntos")
+                    rsp = MsgBox("Capa " & fields(5) & " no encontrada." & Chr(13) & "Se sustitituirá por capa 0. Continuar?", vbYesNo, "Editor de puntos")
                     If rsp = vbNo Then FileClose(fNum) : GoTo lab_2
                     BlkD.Layer = "0"
                 End If
