@@ -122,7 +122,7 @@ namespace GEDLL
             _lispString += ")";
         }
 
-        private void numericTextBox2_TextChanged(object sender, EventArgs e)
+        private void ntxbElevationOffset_TextChanged(object sender, EventArgs e)
         {
 
         }
@@ -559,7 +559,7 @@ namespace GEDLL
             ntxbElevationOffset.TabIndex = 35;
             ntxbElevationOffset.Text = "0.0000";
             ntxbElevationOffset.ValidNumber = false;
-            ntxbElevationOffset.TextChanged += numericTextBox2_TextChanged;
+            ntxbElevationOffset.TextChanged += ntxbElevationOffset_TextChanged;
             // 
             // chkShowGridlines
             // 
