@@ -809,8 +809,8 @@ namespace GEDLL
 		private void btnZoneUTMCalc_Click(object sender, System.EventArgs e)
 		{
 			frmUTMZoneCalc frm = new frmUTMZoneCalc();
-			DialogResult drst22 = frm.ShowDialog();
-			if (drst22 == DialogResult.OK)
+			DialogResult result = frm.ShowDialog();
+			if (result == DialogResult.OK)
 			{
 				numUTMZone.Value = frm._utmZone;
 			}
