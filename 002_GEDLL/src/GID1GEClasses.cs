@@ -431,7 +431,7 @@ namespace GEDLL
         public double[] GetBoundingBox()
         {
             //returns {min x, min y, max x, max y}
-            double[] blah = new double[4];
+            double[] box = new double[4];
             double minx = 0;
             double miny = 0;
             double maxx = 0;
@@ -464,12 +464,12 @@ namespace GEDLL
                     }
                 }
             }
-            blah[0] = minx;
-            blah[1] = miny;
-            blah[2] = maxx;
-            blah[3] = maxy;
+            box[0] = minx;
+            box[1] = miny;
+            box[2] = maxx;
+            box[3] = maxy;
 
-            return blah;
+            return box;
         }
 
         public void Move(CVectorXY offsetVec)
