@@ -158,7 +158,7 @@ namespace GEDLL
                 // Assigning the zone fires numUTMZone_ValueChanged when it differs from the
                 // current value, which updates the grid name and EPSG code; a zone outside 1 to 60
                 // makes NumericUpDown throw.
-                this.numUTMZone.Value = (decimal)fuz._utmZone;
+                this.numUTMZone.Value = fuz._utmZone;
             }
             fuz.Dispose();
         }

@@ -910,7 +910,7 @@ namespace GEDLL
             frmUTMZoneCalc dlg = new frmUTMZoneCalc();
             DialogResult res = dlg.ShowDialog();
             if (res == DialogResult.OK)
-                numUTMZone.Value = (decimal)dlg._utmZone;
+                numUTMZone.Value = dlg._utmZone;
         }
     }
 }
