@@ -665,18 +665,18 @@ namespace GEDLL
 			{
 				try
 				{
-					Profile profRead = new Xml(Functions.GetAppPath() + "\\AppConfig.cfg");
-					profRead.SetValue("GridDatum", "EPSG", m_EPSG);
-					profRead.SetValue("GridDatum", "GridName", m_gridName);
-					profRead.SetValue("GridDatum", "CountryName", m_countryName);
-					profRead.SetValue("GridDatum", "DatumUnitsMeters", rbtnUnitsMeters.Checked);
-					profRead.SetValue("GridDatum", "DatumUnitsFeet", rbtnUnitsFeet.Checked);
+					Profile profile = new Xml(Functions.GetAppPath() + "\\AppConfig.cfg");
+					profile.SetValue("GridDatum", "EPSG", m_EPSG);
+					profile.SetValue("GridDatum", "GridName", m_gridName);
+					profile.SetValue("GridDatum", "CountryName", m_countryName);
+					profile.SetValue("GridDatum", "DatumUnitsMeters", rbtnUnitsMeters.Checked);
+					profile.SetValue("GridDatum", "DatumUnitsFeet", rbtnUnitsFeet.Checked);
 
-					profRead.SetValue("ImportObjectsFromGE", "DatumReadFromGEKMLFile", rbtnImpDataFromGE.Checked);
-					profRead.SetValue("ImportObjectsFromGE", "DatumSelectKMLFile", rbtnSelectKMLFile.Checked);
-					profRead.SetValue("ImportObjectsFromGE", "PlacemarkElevToTerrain", rbtnElevTerrain.Checked);
-					profRead.SetValue("ImportObjectsFromGE", "PlacemarkElevAbsolute", rbtnElevAbs.Checked);
-					profRead.SetValue("ImportObjectsFromGE", "PlacemarkElevZero", rbtnElevZero.Checked);
+					profile.SetValue("ImportObjectsFromGE", "DatumReadFromGEKMLFile", rbtnImpDataFromGE.Checked);
+					profile.SetValue("ImportObjectsFromGE", "DatumSelectKMLFile", rbtnSelectKMLFile.Checked);
+					profile.SetValue("ImportObjectsFromGE", "PlacemarkElevToTerrain", rbtnElevTerrain.Checked);
+					profile.SetValue("ImportObjectsFromGE", "PlacemarkElevAbsolute", rbtnElevAbs.Checked);
+					profile.SetValue("ImportObjectsFromGE", "PlacemarkElevZero", rbtnElevZero.Checked);
 				}
 				catch {}
 			}
